@@ -1,5 +1,19 @@
 Public Module Aloca_MdVariaveis
     ''' <summary>
+    ''' Fixed names, so every run reads and writes the same work files. The extensions match
+    ''' ExtDados and ExtResul.
+    ''' </summary>
+    Public Const ArqTmpDados As String = "TesteMls.mls"
+    Public Const ArqTmpResul As String = "TesteOut.out"
+    Public Const ArqTmpErro As String = "ExecErro.xxx"
+    Public Const ArqTmpFimCalc As String = "FimCalc.out"
+    Public Const ExtDados As String = ".mls"
+    Public Const ExtResul As String = ".out"
+    ''' <summary>
+    ''' File name only, with no folder part.
+    ''' </summary>
+    Public Const NomeExeFortranAloca As String = "NetFlowV5.exe"
+    ''' <summary>
     ''' Indexed by UID. NoIni and NoFim hold NumPonto values, and NoIni 0 marks an unused UID.
     ''' </summary>
     Public Structure t_DadNlnk
@@ -8,6 +22,8 @@ Public Module Aloca_MdVariaveis
         Dim TemResIni As Boolean
         Dim Qref As Double, Qrestr As Double
         Dim Cmax As Double
+        Public idEvol As Integer
+        Public FORest As Integer
     End Structure
 
     ''' <summary>
@@ -23,6 +39,8 @@ Public Module Aloca_MdVariaveis
         Dim Dem As Double 'demanda total no tempo
         Dim Lanc As Single
         Dim PtoLanc As Integer 'num ponto de lançamento obrigatório
+        Public DemFornecida As Double ' Demanda em m3/s
+        Public idEvol As Integer
     End Structure
 
     Public Structure t_VarResulLnk

@@ -1040,7 +1040,7 @@ Public Module BaseGis_MdRotinas
     ''' are found by name, so their order does not matter. A missing column, or a type that does not
     ''' fit GetBoolean or GetByte, ends in the message and Nothing.
     ''' </summary>
-    Public Function LeGeraisDoWorkBco() As Comum.Comum_MdVariaveis.t_Gerais
+    Friend Function LeGeraisDoWorkBco() As Comum.Comum_MdVariaveis.t_Gerais
 
         Dim Conexao As OleDb.OleDbConnection
         Dim RSet As OleDb.OleDbDataReader
