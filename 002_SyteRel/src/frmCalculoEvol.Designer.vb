@@ -22,6 +22,7 @@ Partial Class frmCalculoEvol
       Me.pgBar = New System.Windows.Forms.ProgressBar
       Me.lblProgresso = New System.Windows.Forms.Label
       Me.lblConstraints = New System.Windows.Forms.Label
+      Me.botParar = New System.Windows.Forms.Button
       Me.SuspendLayout()
       '
       'LblCalc
@@ -62,11 +63,20 @@ Partial Class frmCalculoEvol
       Me.lblConstraints.TabIndex = 10
       Me.lblConstraints.Text = "REstrição"
       '
+      'botParar
+      '
+      Me.botParar.Location = New System.Drawing.Point(343, 140)
+      Me.botParar.Name = "botParar"
+      Me.botParar.Size = New System.Drawing.Size(75, 23)
+      Me.botParar.TabIndex = 11
+      Me.botParar.Text = "Parar"
+      '
       'frmCalculoEvol
       '
       Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-      Me.ClientSize = New System.Drawing.Size(428, 151)
+      Me.ClientSize = New System.Drawing.Size(428, 173)
       Me.ControlBox = False
+      Me.Controls.Add(Me.botParar)
       Me.Controls.Add(Me.lblConstraints)
       Me.Controls.Add(Me.lblProgresso)
       Me.Controls.Add(Me.pgBar)
@@ -88,4 +98,5 @@ Partial Class frmCalculoEvol
     Public WithEvents lblProgresso As System.Windows.Forms.Label
     Public WithEvents lblConstraints As System.Windows.Forms.Label
     Public WithEvents LblCalc As System.Windows.Forms.Label
+    Friend WithEvents botParar As System.Windows.Forms.Button
 End Class

@@ -10,7 +10,7 @@ Public Class frmCalculoEvol
 
    Public Property bgWorker() As BackgroundWorker
 
-   Private Sub botParar_Click(ByVal sender As Object, ByVal e As System.EventArgs) 
+   Private Sub botParar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles botParar.Click
 
       ' Only requests a stop; the running work must poll CancellationPending itself.
       bgWorker.CancelAsync()

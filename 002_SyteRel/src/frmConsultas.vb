@@ -668,13 +668,13 @@ Sai:
         MontaWhere = Sql_Processa
     End Function
 
-    Private Sub Planilha_CellClick(ByVal sender As Object, ByVal e As FarPoint.Win.Spread.CellClickEventArgs)
+    Private Sub Planilha_CellClick(ByVal sender As Object, ByVal e As FarPoint.Win.Spread.CellClickEventArgs) Handles Planilha.CellClick
         RClick = e.Row
         CClick = e.Column
         BotLoca.Enabled = True
     End Sub
 
-    Private Sub Planilha_CellDoubleClick(ByVal sender As Object, ByVal e As FarPoint.Win.Spread.CellClickEventArgs)
+    Private Sub Planilha_CellDoubleClick(ByVal sender As Object, ByVal e As FarPoint.Win.Spread.CellClickEventArgs) Handles Planilha.CellDoubleClick
         Call Localiza()
     End Sub
 
@@ -682,7 +682,7 @@ Sai:
     ''' Clears the map selection, then selects the shape for every row in every selected range of
     ''' the sheet. The count shown is the number of rows processed.
     ''' </summary>
-    Private Sub Planilha_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Planilha_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Planilha.MouseUp
 
         Try
 

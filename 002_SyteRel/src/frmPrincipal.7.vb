@@ -294,7 +294,7 @@ Partial Public Class frmPrincipal
         MiniMapRefresh(GIS, GisM)
     End Sub
 
-    Private Sub GisLegenda_KeyPressEx(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress, GisLegenda.KeyPressEx
+    Private Sub GisLegenda_KeyPressEx(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress, GisLegenda.KeyPressEx, GIS.KeyPressEx
         Select Case e.KeyChar
             Case "Z"c, "z"c
                 TBar.Buttons(BtnZoom.Name).ImageIndex = 7

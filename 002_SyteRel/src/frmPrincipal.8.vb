@@ -568,7 +568,7 @@ Partial Public Class frmPrincipal
         StatBar.Panels(4).Text = ""
     End Sub
 
-    Private Sub MenuLayImporta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuLayImporta.Click
+    Private Sub MenuLayImporta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuLayImporta.Click, CtxMenuImporta.Click
         Dim SomenteNome As String
         Dim Layer As TGIS_LayerAbstract = Nothing
         Dim LayVetor As TGIS_LayerVector
@@ -654,7 +654,7 @@ Partial Public Class frmPrincipal
         End Try
     End Sub
 
-    Private Sub MenuLayLeBco_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuLayLeBco.Click
+    Private Sub MenuLayLeBco_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuLayLeBco.Click, CtxMenuLeBco.Click
         Dim ListaLayers As New frmViewLayer(0)
         ' True when only the four network layers are loaded. Only then is the view zoomed to full
         ' extent after loading, so later additions keep the current view.
