@@ -356,7 +356,7 @@ Module Aloca_MdRotinas
             '
             With ChamaExe
                 With .StartInfo
-                    .FileName = CHR(34) & PathExeAloca & "NetFlowV5.exe" & CHR(34)
+                    .FileName = PathExeAloca & "NetFlowV5.exe"
                     .Arguments = CHR(34) & PathExeAloca & "TesteMls.mls" & CHR(34) &
                                 " " & CHR(34) & PathExeAloca & NomeArqTopo & ".out" & CHR(34) &
                                 " " & CHR(34) & PathExeAloca & "ExecErro.xxx" & CHR(34) &
