@@ -74,8 +74,8 @@ Public Class FormataSpreadWeb
       With .Sheets(0)
         '---------------------
         ' Configuração do Sheet
-        .ColumnCount = linhas
-        .RowCount = colunas
+        .ColumnCount = colunas
+        .RowCount = linhas
         .DefaultStyle.Font.Name = "Verdana"
         .DefaultStyle.Font.Size = FontUnit.XXSmall
         .PageSize = 100
