@@ -73,7 +73,7 @@ Namespace FarPoint.Win.Spread.CellType
         Friend Overrides Function Parse(ByVal text As String) As Object
             Dim d As Double
             If String.IsNullOrEmpty(text) Then Return Nothing
-            If Double.TryParse(text, NumberStyles.Any, CultureInfo.CurrentCulture, d) Then Return d
+            If Double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, d) Then Return d
             Return text
         End Function
 
@@ -81,7 +81,7 @@ Namespace FarPoint.Win.Spread.CellType
             If value Is Nothing OrElse TypeOf value Is DBNull Then Return True
             Dim d As Double
             If TypeOf value Is String Then
-                If Not Double.TryParse(CStr(value), NumberStyles.Any, CultureInfo.CurrentCulture, d) Then Return False
+                If Not Double.TryParse(CStr(value), NumberStyles.Float, CultureInfo.CurrentCulture, d) Then Return False
             ElseIf IsNumeric(value) Then
                 d = CDbl(value)
             Else

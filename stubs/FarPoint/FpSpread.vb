@@ -247,7 +247,9 @@ Namespace FarPoint.Win.Spread
 
         Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
             MyBase.OnHandleCreated(e)
-            If _refreshPending Then RefreshGrid()
+            ' Mono makes the form's BindingContext on first use, and that rebinds the grid and ends
+            ' its edit; make it now, before any combo cell is edited.
+            If _grid.BindingContext IsNot Nothing AndAlso _refreshPending Then RefreshGrid()
         End Sub
 
         ''' <summary>Redraws the grid from the sheet once the caller's current work is done.</summary>
@@ -298,12 +300,11 @@ Namespace FarPoint.Win.Spread
             Dim rows(sh.RowCount - 1) As DataGridViewRow
             For r As Integer = 0 To sh.RowCount - 1
                 Dim row As New DataGridViewRow
-                row.CreateCells(g)
                 For c As Integer = 0 To sh.ColumnCount - 1
                     Dim d As CellData = sh.Store.GetData(r, c)
                     Dim t As BaseCellType = sh.Store.TypeAt(r, c)
-                    If d IsNot Nothing AndAlso d.CellType IsNot Nothing AndAlso d.CellType IsNot sh.Columns(c).CellType Then row.Cells(c) = NewCell(t)
-                    Dim cell As DataGridViewCell = row.Cells(c)
+                    Dim cell As DataGridViewCell = NewCell(t)
+                    row.Cells.Add(cell)
                     If TypeOf cell Is DataGridViewComboBoxCell Then CType(cell, DataGridViewComboBoxCell).Items.AddRange(CType(t, ComboBoxCellType).Items)
                     cell.Value = If(TypeOf t Is CheckBoxCellType, CObj(CheckBoxCellType.ToBoolean(If(d Is Nothing, Nothing, d.Value))), sh.Store.TextAt(r, c))
                     cell.ReadOnly = (d IsNot Nothing AndAlso d.Locked) OrElse (t IsNot Nothing AndAlso t.IsReadOnly)
