@@ -311,11 +311,12 @@ Namespace FarPoint.Win.Spread
                     If d IsNot Nothing AndAlso Not d.BackColor.IsEmpty Then cell.Style.BackColor = d.BackColor
                     Dim h As CellHorizontalAlignment = If(d Is Nothing, CellHorizontalAlignment.General, d.HorizontalAlignment)
                     If h = CellHorizontalAlignment.General Then h = sh.Columns(c).HorizontalAlignment
+                    If h = CellHorizontalAlignment.General AndAlso TypeOf t Is NumberCellType Then h = CellHorizontalAlignment.Right
                     Dim v As CellVerticalAlignment = If(d Is Nothing, CellVerticalAlignment.General, d.VerticalAlignment)
                     If h <> CellHorizontalAlignment.General OrElse v <> CellVerticalAlignment.General Then cell.Style.Alignment = Alignment(h, v)
                 Next
                 Dim head As CellData = sh.RowHeader.Store.GetData(r, 0)
-                If head IsNot Nothing Then row.HeaderCell.Value = Convert.ToString(head.Value)
+                row.HeaderCell.Value = If(head Is Nothing, CStr(r + 1), Convert.ToString(head.Value))
                 rows(r) = row
             Next
             g.Rows.AddRange(rows)
