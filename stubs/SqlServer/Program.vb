@@ -29,7 +29,7 @@ Module Program
 
     ''' Atende uma conexão: lê mensagens TDS e responde a cada uma.
     Private Sub Sessao(ByVal cliente As TcpClient)
-        Using cli As IDisposable = cliente, con As New SqliteConnection("Data Source=" & ArquivoBanco & ";Default Timeout=30")
+        Using cli As TcpClient = cliente, con As New SqliteConnection("Data Source=" & ArquivoBanco & ";Default Timeout=30")
             con.Open()
             Dim s = cliente.GetStream()
             Do
