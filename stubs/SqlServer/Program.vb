@@ -31,27 +31,30 @@ Module Program
     Private Sub Sessao(ByVal cliente As TcpClient)
         Using cli As TcpClient = cliente, con As New SqliteConnection("Data Source=" & ArquivoBanco & ";Default Timeout=30")
             con.Open()
-            Dim s = cliente.GetStream()
-            Do
-                Dim tipo As Byte
-                Dim msg = LeMensagem(s, tipo)
-                If msg Is Nothing Then Exit Do
-                Dim resp As New MemoryStream
-                Dim w As New BinaryWriter(resp)
-                Select Case tipo
-                    Case &H12 : PreLogin(w)
-                    Case &H10 : Login(w)
-                    Case &H1 ' SQL batch: ALL_HEADERS + texto
-                        Dim ini = BitConverter.ToInt32(msg, 0)
-                        Executa(w, con, Encoding.Unicode.GetString(msg, ini, msg.Length - ini), Nothing, False)
-                    Case &H3 : Rpc(w, con, msg)
-                    Case &H6 : Done(w, &HFD, &H20, 0, 0) ' attention
-                    Case Else
-                        Erro(w, "Tipo de mensagem TDS não suportado: " & tipo)
-                        Done(w, &HFD, 2, 0, 0)
-                End Select
-                Envia(s, resp.ToArray())
-            Loop
+            Dim s = cli.GetStream()
+            Try
+                Do
+                    Dim tipo As Byte
+                    Dim msg = LeMensagem(s, tipo)
+                    If msg Is Nothing Then Exit Do
+                    Dim resp As New MemoryStream
+                    Dim w As New BinaryWriter(resp)
+                    Select Case tipo
+                        Case &H12 : PreLogin(w)
+                        Case &H10 : Login(w)
+                        Case &H1 ' SQL batch: ALL_HEADERS + texto
+                            Dim ini = BitConverter.ToInt32(msg, 0)
+                            Executa(w, con, Encoding.Unicode.GetString(msg, ini, msg.Length - ini), Nothing, False)
+                        Case &H3 : Rpc(w, con, msg)
+                        Case &H6 : Done(w, &HFD, &H20, 0, 0) ' attention
+                        Case Else
+                            Erro(w, "Tipo de mensagem TDS não suportado: " & tipo)
+                            Done(w, &HFD, 2, 0, 0)
+                    End Select
+                    Envia(s, resp.ToArray())
+                Loop
+            Catch ex As IOException ' o cliente caiu
+            End Try
         End Using
     End Sub
 
