@@ -151,6 +151,7 @@ Public Class BancoSQL
                 If Not _Rd.IsClosed Then
                     _Rd.Close()
                     _conectar()
+                    _Com.Connection = _Conexao
                 End If
             End If
 
