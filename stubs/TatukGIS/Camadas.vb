@@ -294,14 +294,15 @@ Namespace TatukGIS.NDK
 
         ''' <summary>
         ''' Starts a walk over the shapes whose extent meets extent, that match the query and, when a
-        ''' shape and a DE-9IM pattern are given, whose relation to that shape matches the pattern.
+        ''' shape and a DE-9IM pattern are given, to which that shape relates by the pattern (so
+        ''' "T*****FF*" finds the shapes the given polygon contains).
         ''' </summary>
         Public Function FindFirst(extent As TGIS_Extent, query As String, shape As TGIS_Shape, de9im As String, skipDeleted As Boolean) As TGIS_Shape
             Abre()
             Dim Outra As Geometry = Nothing
             If shape IsNot Nothing AndAlso Not String.IsNullOrEmpty(de9im) Then Outra = shape.Geometria()
             mBusca = Formas.Where(Function(s) (extent Is Nothing OrElse s.Extent.Cruza(extent)) AndAlso
-                Consulta.Casa(s, query) AndAlso (Outra Is Nothing OrElse s.Geometria().Relate(Outra, de9im))).ToList()
+                Consulta.Casa(s, query) AndAlso (Outra Is Nothing OrElse Outra.Relate(s.Geometria(), de9im))).ToList()
             mBuscaPos = 0
             Return FindNext()
         End Function
