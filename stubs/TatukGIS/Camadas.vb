@@ -66,7 +66,7 @@ Namespace TatukGIS.NDK
             Set(value As Boolean)
                 mAtivo = value
                 If value Then Abre()
-                Visor?.Invalidate()
+                Visor?.Mudou()
             End Set
         End Property
 
@@ -89,7 +89,7 @@ Namespace TatukGIS.NDK
                 Dim L = Visor.Items.Lista
                 L.Remove(Me)
                 L.Insert(Math.Max(0, Math.Min(L.Count, L.Count - value)), Me)
-                Visor.Invalidate()
+                Visor.Mudou()
             End Set
         End Property
 

@@ -217,7 +217,7 @@ Namespace TatukGIS.NDK
         Private Sub Vista(cx As Double, cy As Double, zoom As Double)
             If Double.IsNaN(zoom) OrElse Double.IsInfinity(zoom) OrElse zoom <= 0 Then Exit Sub
             mCx = cx : mCy = cy : mZoom = zoom
-            mVistaDefinida = True
+            If Not IsEmpty Then mVistaDefinida = True
             Invalidate()
             If mAvisando Then Exit Sub
             mAvisando = True
@@ -398,6 +398,7 @@ Namespace TatukGIS.NDK
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             Focus()
+            MyBase.OnMouseDown(e)
             mApertado = e.Location
             mUltimo = e.Location
             mVertice = -1
@@ -408,7 +409,6 @@ Namespace TatukGIS.NDK
                     If Math.Abs(P.X - e.X) <= 5 AndAlso Math.Abs(P.Y - e.Y) <= 5 Then mVertice = I : Exit For
                 Next
             End If
-            MyBase.OnMouseDown(e)
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
