@@ -168,7 +168,10 @@ Namespace TatukGIS.NDK
 
         Public Sub FullExtent()
             Dim E = Extent
-            If Not E.Vazio Then VisibleExtent = E
+            If E.Vazio Then Exit Sub
+            ' A margin of 5% on each side keeps the outermost shapes off the edges.
+            Dim Mx = (E.XMax - E.XMin) * 0.05, My = (E.YMax - E.YMin) * 0.05
+            VisibleExtent = New TGIS_Extent(E.XMin - Mx, E.YMin - My, E.XMax + Mx, E.YMax + My)
         End Sub
 
         Private ReadOnly Property Largura As Integer
@@ -190,8 +193,9 @@ Namespace TatukGIS.NDK
             End Get
             Set(value As TGIS_Extent)
                 If value Is Nothing OrElse value.Vazio Then Exit Property
-                Dim W = Math.Max(value.XMax - value.XMin, 0.000001), H = Math.Max(value.YMax - value.YMin, 0.000001)
-                Vista((value.XMin + value.XMax) / 2, (value.YMin + value.YMax) / 2, Math.Min(Largura / W, Altura / H))
+                Dim W = value.XMax - value.XMin, H = value.YMax - value.YMin
+                If W <= 0 AndAlso H <= 0 Then W = 100 : H = 100
+                Vista((value.XMin + value.XMax) / 2, (value.YMin + value.YMax) / 2, Math.Min(Largura / Math.Max(W, 0.000000001), Altura / Math.Max(H, 0.000000001)))
             End Set
         End Property
 
@@ -268,12 +272,12 @@ Namespace TatukGIS.NDK
 
         ''' <summary>Puts the drawn map on the clipboard as a bitmap.</summary>
         Public Sub PrintClipboard()
-            Using B As New Bitmap(Largura, Altura)
-                Using G = Graphics.FromImage(B)
-                    Desenha(G)
-                End Using
-                Clipboard.SetImage(B)
+            ' Not disposed: the clipboard may read the image later.
+            Dim B As New Bitmap(Largura, Altura)
+            Using G = Graphics.FromImage(B)
+                Desenha(G)
             End Using
+            Clipboard.SetImage(B)
         End Sub
 
         Public Property Mode As TGIS_ViewerMode
