@@ -159,6 +159,8 @@ Namespace TatukGIS.NDK
             End Get
             Set(value As TGIS_ParamsSection)
                 If value Is Nothing Then Exit Property
+                ' A section of another layer is copied, so the two layers do not share it.
+                If value.Dono IsNot Nothing AndAlso value.Dono IsNot Me Then value = value.Clona()
                 value.Dono = Me
                 Secoes(Atual) = value
             End Set

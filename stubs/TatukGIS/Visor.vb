@@ -479,14 +479,6 @@ Namespace TatukGIS.NDK
             If Melhor IsNot Nothing Then pt.X = Melhor.X : pt.Y = Melhor.Y
         End Sub
 
-        ''' <summary>The wheel zooms in or out keeping the map point under the mouse in place.</summary>
-        Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
-            Dim P = ScreenToMap(e.Location)
-            Dim Novo = mZoom * Math.Pow(1.25, e.Delta / 120.0)
-            Vista(P.X - (e.X - Largura / 2) / Novo, P.Y + (e.Y - Altura / 2) / Novo, Novo)
-            MyBase.OnMouseWheel(e)
-        End Sub
-
         Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
             RaiseEvent KeyPressEx(Me, e)
             MyBase.OnKeyPress(e)
