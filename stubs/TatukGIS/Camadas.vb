@@ -323,7 +323,9 @@ Namespace TatukGIS.NDK
                 Dim S = Formas(I)
                 Dim E = S.Extent
                 If E.Vazio OrElse pt.X < E.XMin - prec OrElse pt.X > E.XMax + prec OrElse pt.Y < E.YMin - prec OrElse pt.Y > E.YMax + prec Then Continue For
-                Dim D = S.Geometria().Distance(P)
+                Dim G = S.Geometria()
+                If G.IsEmpty Then Continue For
+                Dim D = G.Distance(P)
                 If D <= prec AndAlso D < MelhorD Then
                     Melhor = S : MelhorD = D
                 End If
