@@ -85,8 +85,8 @@ Namespace TatukGIS.NDK
         Private ReadOnly mCamposNovos As New List(Of TGIS_FieldInfo)
 
         Private Function Conecta() As SqliteConnection
-            Dim Fonte = Regex.Match(SQLParameter("ADO"), "data\s+source\s*=\s*([^;]+)", RegexOptions.IgnoreCase).Groups(1).Value.Trim()
-            Dim Cs As New SqliteConnectionStringBuilder With {.DataSource = Fonte, .FailIfMissing = True, .DefaultTimeout = 30}
+            Dim Jet As New Common.DbConnectionStringBuilder With {.ConnectionString = SQLParameter("ADO")}
+            Dim Cs As New SqliteConnectionStringBuilder With {.DataSource = CStr(Jet("Data source")), .FailIfMissing = True, .DefaultTimeout = 30}
             Dim Cnx As New SqliteConnection(Cs.ConnectionString)
             Cnx.Open()
             Return Cnx
