@@ -323,8 +323,15 @@ Namespace TatukGIS.NDK
                     If Valor Is Nothing OrElse C Is Nothing Then Continue For
                     Dim P = MapToScreen(C.X, C.Y)
                     Dim Tam = g.MeasureString(CStr(Valor), Font)
-                    Using B As New SolidBrush(R.Item2.Labels.Color)
-                        g.DrawString(CStr(Valor), Font, B, P.X - Tam.Width / 2, P.Y - Tam.Height - 4)
+                    Dim Caixa As New RectangleF(P.X - Tam.Width / 2, P.Y - Tam.Height - 4, Tam.Width, Tam.Height)
+                    ' Labels.Color and Pattern are the label's box; the text takes the viewer's ForeColor.
+                    If R.Item2.Labels.Pattern = TGIS_BrushStyle.Solid Then
+                        Using B As New SolidBrush(R.Item2.Labels.Color)
+                            g.FillRectangle(B, Caixa)
+                        End Using
+                    End If
+                    Using B As New SolidBrush(ForeColor)
+                        g.DrawString(CStr(Valor), Font, B, Caixa.Location)
                     End Using
                 Next
             Next
@@ -352,13 +359,16 @@ Namespace TatukGIS.NDK
 
         Private Sub DesenhaForma(g As Graphics, s As TGIS_Shape, sec As TGIS_ParamsSectionVector, transparencia As Integer)
             Dim Destaque = s.IsSelected OrElse s.Piscando
+            ' The selection colour, or red where it would not show against the background.
+            Dim CorSel = If(Math.Abs(SelectionColor.GetBrightness() - BackColor.GetBrightness()) < 0.3, Color.Red, SelectionColor)
+            Dim Extra = If(Destaque, Pixels(SelectionWidth, 2, 4), 0)
             Dim Partes = s.Partes.Where(Function(p) p.Count > 0).Select(Function(p) p.Select(Function(q) MapToScreen(q.X, q.Y)).ToArray()).ToList()
             If Partes.Count = 0 Then Exit Sub
             Select Case s.ShapeType
                 Case TGIS_ShapeType.Point, TGIS_ShapeType.MultiPoint
                     Dim M = sec.Marker
-                    Dim Tam = Pixels(M.Size, 4, 40)
-                    Using Preenche As New SolidBrush(If(Destaque, SelectionColor, M.Color)), Contorno As New Pen(M.OutlineColor, Pixels(M.OutlineWidth, 1, 5))
+                    Dim Tam = Pixels(M.Size, 6, 40) + Extra
+                    Using Preenche As New SolidBrush(If(Destaque, CorSel, M.Color)), Contorno As New Pen(M.OutlineColor, Pixels(M.OutlineWidth, 1, 5))
                         For Each P In Partes.SelectMany(Function(x) x)
                             Dim R As New RectangleF(P.X - Tam / 2, P.Y - Tam / 2, Tam, Tam)
                             Dim Forma As New GraphicsPath
@@ -373,7 +383,7 @@ Namespace TatukGIS.NDK
                     End Using
                 Case TGIS_ShapeType.Arc
                     Dim Ln = sec.Line
-                    Using Caneta As New Pen(If(Destaque, SelectionColor, Ln.Color), Pixels(Ln.Width, 1, 8) + If(Destaque, SelectionWidth, 0))
+                    Using Caneta As New Pen(If(Destaque, CorSel, Ln.Color), Pixels(Ln.Width, 1, 8) + Extra)
                         If Ln.Style = TGIS_PenStyle.Dot Then Caneta.DashStyle = DashStyle.Dot
                         For Each P In Partes
                             If P.Length > 1 Then g.DrawLines(Caneta, P)
@@ -391,7 +401,7 @@ Namespace TatukGIS.NDK
                                 g.FillPath(B, Caminho)
                             End Using
                         End If
-                        Using Caneta As New Pen(If(Destaque, SelectionColor, A.OutlineColor), Pixels(A.OutlineWidth, 1, 6) + If(Destaque, SelectionWidth, 0))
+                        Using Caneta As New Pen(If(Destaque, CorSel, A.OutlineColor), Pixels(A.OutlineWidth, 1, 6) + Extra)
                             g.DrawPath(Caneta, Caminho)
                         End Using
                     End Using
