@@ -1,0 +1,102 @@
+Imports System.Globalization
+Imports System.IO
+Imports SyteRel.Comum
+Imports Xunit
+
+''' <summary>
+''' "Calcular" with the Out-of-Kilter engine (Aloca_MdRotinas.CalculaAloca) end to end: network file,
+''' NetFlowV5.exe, results file and results tables. The program runs NetFlowV5.exe and writes its files
+''' beside the running exe, which under dotnet test is the test host, so the solver is copied there
+''' (paths end in "\": needs MONO_IOMAP=all).
+''' </summary>
+Public Class CalculaAlocaTests
+    Implements IDisposable
+
+    Private ReadOnly Arq As String = BancoDeTeste.Novo()
+    Private ReadOnly Pasta As String = Path.GetDirectoryName(Application.ExecutablePath)
+    Private ReadOnly Avisos As New List(Of String)
+
+    Public Sub New()
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetFlowV5.exe"), Path.Combine(Pasta, "NetFlowV5.exe"), True)
+        WorkBco = Arq
+        CnxString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Arq
+        NomeBcoAcqua = ""
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim Topo As String = Path.GetFileNameWithoutExtension(Arq)
+        For Each F As String In {"NetFlowV5.exe", "TesteMls.mls", "TesteOut.out", "ExecErro.xxx", "FimCalc.out", Topo & ".mls", Topo & ".out"}
+            File.Delete(Path.Combine(Pasta, F))
+        Next
+        File.Delete(Arq)
+    End Sub
+
+    ''' Runs the calculation, closing (and noting the caption of) every message box it shows.
+    Private Function Calcula() As Boolean
+        Dim T As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X.Modal).ToList()
+                                   Avisos.Add(F.Text) : F.Close()
+                               Next
+                           End Sub
+        T.Start()
+        Calcula = CalculaAloca(Nothing)
+        T.Dispose()
+    End Function
+
+    ' One column of a results table by its key.
+    Private Function Tabela(ByVal Nome As String, ByVal Chave As String, ByVal Campo As String) As Dictionary(Of Integer, Double)
+        Dim R As New Dictionary(Of Integer, Double)
+        For Each Par As String In CStr(BancoDeTeste.Valor(Arq, "SELECT group_concat(" & Chave & " || '=' || " & Campo & ", ';') FROM " & Nome)).Split(";"c)
+            R(CInt(Par.Split("="c)(0))) = Math.Round(Double.Parse(Par.Split("="c)(1), CultureInfo.InvariantCulture), 4)
+        Next
+        Return R
+    End Function
+
+    ' R1 (Qreg 5) -> N2 -> D3 (4 m3/s, priority 5) -> D4 (4 m3/s, priority 1) -> N5; link 2 brings 0.5 of
+    ' its own into D3. 5.5 m3/s for 8 of demand: D4, the higher priority though downstream, is served first.
+    Private Sub Rede(ByVal LancD4 As Double)
+        BancoDeTeste.Executa(Arq,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 5)",
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1), (2, 'N5', 5, 1)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D3', 3, 3, 4, 5)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior, Lanc, PtoLanc) VALUES (2, 'D4', 4, 3, 4, 1, " &
+                LancD4.ToString(CultureInfo.InvariantCulture) & ", 2)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 3, 0.5), " &
+                "(3, 'L3', 3, 4, 0), (4, 'L4', 4, 5, 0)")
+    End Sub
+
+    <Fact>
+    Public Sub Calcular_AtendeAntesAPrioridadeMaiorEODeficitFicaNaMenor()
+        Rede(0)
+        Assert.True(Calcula())
+        Assert.Empty(Avisos)
+        Assert.Equal(New Dictionary(Of Integer, Double) From {{3, 2.5}, {4, 0}}, Tabela("Aloca_ResulDem", "Dem", "Deficit"))
+        Assert.Equal(New Dictionary(Of Integer, Double) From {{1, 5}, {2, 5}, {3, 4}, {4, 0}}, Tabela("Aloca_ResulLnk", "Lnk", "VazOtima"))
+        Assert.Equal(0.625, CDbl(BancoDeTeste.Valor(Arq, "SELECT Falha FROM Tk_Dem_FEA WHERE NumPonto = 3")), 4)
+    End Sub
+
+    <Fact>
+    Public Sub Calcular_RetornoDaDemandaReentraNoSeuPonto()
+        ' D4 returns 50 % of what it takes to N2, upstream of D3, which then lacks only 0.5.
+        Rede(2)
+        Assert.True(Calcula())
+        Assert.Equal(New Dictionary(Of Integer, Double) From {{3, 0.5}, {4, 0}}, Tabela("Aloca_ResulDem", "Dem", "Deficit"))
+        Assert.Equal(2.0, CDbl(BancoDeTeste.Valor(Arq, "SELECT TransfPara FROM Aloca_ResulDem WHERE Dem = 4")), 4)
+        Assert.Equal(7.0, CDbl(BancoDeTeste.Valor(Arq, "SELECT VazOtima FROM Aloca_ResulLnk WHERE Lnk = 2")), 4)
+    End Sub
+
+    <Fact>
+    Public Sub Calcular_RedeSemSaidaNaoTemSolucao()
+        ' R1 -> D3 <-> N2: the water D3 does not take has nowhere to go.
+        BancoDeTeste.Executa(Arq,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 5)",
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D3', 3, 3, 2, 1)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim) VALUES (1, 'L1', 1, 3), (2, 'L2', 3, 2), (3, 'L3', 2, 3)")
+        Assert.False(Calcula())
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.Equal("F", File.ReadAllLines(Path.Combine(Pasta, "FimCalc.out"))(0))
+        Assert.Equal(0L, CLng(BancoDeTeste.Valor(Arq, "SELECT COUNT(*) FROM Aloca_ResulDem")))
+    End Sub
+End Class
