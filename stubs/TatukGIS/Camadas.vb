@@ -42,7 +42,7 @@ Namespace TatukGIS.NDK
         Public Property Transparency As Integer
         Public ReadOnly Property ParamsList As New TGIS_ParamsList
 
-        Public Overridable ReadOnly Property SubType As TGIS_LayerSubType
+        Public ReadOnly Property SubType As TGIS_LayerSubType
             Get
                 Return TGIS_LayerSubType.Vector
             End Get
@@ -231,9 +231,15 @@ Namespace TatukGIS.NDK
             Return AddShape(shp, True)
         End Function
 
-        ''' <summary>Adds a copy of shp with a new uid; copy keeps the values of the fields this layer has.</summary>
+        ''' <summary>Adds a copy of shp with a new uid; copy also brings its values, adding the fields of its layer that this one lacks.</summary>
         Public Function AddShape(shp As TGIS_Shape, copy As Boolean) As TGIS_Shape
             Abre()
+            If copy AndAlso shp.Camada IsNot Nothing AndAlso shp.Camada IsNot Me Then
+                For I = 0 To shp.Camada.Fields.Count - 1
+                    Dim F = shp.Camada.FieldInfo(I)
+                    If Not F.Deleted Then AddField(F.NewName, F.FieldType, F.Width, F.Decimals)
+                Next
+            End If
             Dim S = shp.Copia()
             S.Valores.Clear()
             Insere(S)
