@@ -438,8 +438,9 @@ Partial Public Class frmPrincipal
     'Grava a Área Limite no Banco de Dados
     Private Function SalvaAreaLimite() As Boolean
         Dim LayerArea As New TGIS_LayerVector
-        ' The boundary is taken as the shape with uid 1 of the area layer.
-        ShpArea = LayArea.GetShape(1)
+        ' The boundary is the last shape of the area layer: a captured area comes after the empty
+        ' polygon TracaArea made first.
+        ShpArea = LayArea.GetShape(LayArea.GetLastUid)
         With LayerArea
             ' An empty name, including a cancelled prompt, aborts with nothing saved.
             .Caption = PelsaVex.Uteis.InputBox.Show("Forneça um nome para esta Área Limite.", "Nome da Área Limite", "").Text
