@@ -982,13 +982,8 @@ Public Module BaseGis_MdRotinas
 
             UmLayer.SQLParameter("Storage") = "Native"
 
-            ' Area tables are opened by their table name; all others by the viewer name found in
-            ' Nome_Layer.
-            If Tabela.StartsWith("Ar_Lmt") Then
-                UmLayer.SQLParameter("LAYER") = Tabela
-            Else
-                UmLayer.SQLParameter("LAYER") = NomeLayer
-            End If
+            ' Every layer is opened by its table name, the LAYER that GravaFeicao created it with.
+            UmLayer.SQLParameter("LAYER") = Tabela
 
             UmLayer.SQLParameter("DIALECT") = "MSJET"
             UmLayer.SQLParameter("ADO") = Comum.Comum_MdVariaveis.CnxString
