@@ -53,6 +53,8 @@ Public Class frmDadRes
         Dim _CoefAeracaoDiss As Double
         Dim _volResh As Double
 
+        ' Mono raises FormClosing before the Ok button's Click, so its DialogResult counts as the click.
+        If DialogResult = DialogResult.OK Then flagClicouBtnOk = True
         If flagClicouBtnOk Then
 
             Try
