@@ -44,10 +44,11 @@ Public Class frmConsultas
 
     ''' <summary>
     ''' Runs on every activation. NomeLay is cleared at the end, so the attribute-table setup
-    ''' happens only once.
+    ''' happens only once. Shown runs it as well, for a display with no window manager, where no
+    ''' activation comes.
     ''' </summary>
     Sub BaseGis_FrConsultas_Activated(ByVal sender As Object, ByVal e As System.EventArgs) _
-         Handles Me.Activated
+         Handles Me.Activated, Me.Shown
 
         If Not TudoOk Then
             Me.Close()

@@ -229,6 +229,7 @@ Partial Public Class frmPrincipal
     ''' </summary>
     Private Sub MenuAreaLimApaga_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuAreaLimApaga.Click, CtxMenuAreaLimApaga.Click
         If GIS.Get(NomeArea) IsNot Nothing Then GIS.Delete(NomeArea)
+        If GisM.Get(NomeArea) IsNot Nothing Then GisM.Delete(NomeArea)
         NomeArea = ""
         LayArea = Nothing
         ShpArea = Nothing
