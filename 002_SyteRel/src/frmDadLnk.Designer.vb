@@ -126,7 +126,7 @@ Partial Class frmDadLnk
         '
         'TxtQref
         '
-        Me.TxtQref.Location = New System.Drawing.Point(312, 21)
+        Me.TxtQref.Location = New System.Drawing.Point(322, 21)
         Me.TxtQref.Name = "TxtQref"
         Me.TxtQref.Size = New System.Drawing.Size(70, 20)
         Me.TxtQref.TabIndex = 1
@@ -134,7 +134,7 @@ Partial Class frmDadLnk
         'LblQrestr
         '
         Me.LblQrestr.AutoSize = True
-        Me.LblQrestr.Location = New System.Drawing.Point(384, 25)
+        Me.LblQrestr.Location = New System.Drawing.Point(402, 25)
         Me.LblQrestr.Name = "LblQrestr"
         Me.LblQrestr.Size = New System.Drawing.Size(110, 13)
         Me.LblQrestr.TabIndex = 5
@@ -142,9 +142,9 @@ Partial Class frmDadLnk
         '
         'TxtQrestr
         '
-        Me.TxtQrestr.Location = New System.Drawing.Point(498, 21)
+        Me.TxtQrestr.Location = New System.Drawing.Point(512, 21)
         Me.TxtQrestr.Name = "TxtQrestr"
-        Me.TxtQrestr.Size = New System.Drawing.Size(70, 20)
+        Me.TxtQrestr.Size = New System.Drawing.Size(60, 20)
         Me.TxtQrestr.TabIndex = 2
         '
         'tabQual

@@ -68,6 +68,40 @@ Public Class ProjetoTests
     End Sub
 
     <Fact>
+    Public Sub DadosDoLink_OkGravaOsValoresEApagaOsResultados()
+        BancoDeTeste.Novo(Work)
+        BancoDeTeste.Executa(Work, "INSERT INTO Aloca_ResulLnk (Lnk) VALUES (1)")
+        Dim V As New TGIS_ViewerWnd
+        LeDoWorkBco(NomeTabela(4), NomeLayer(4), V)
+        Dim Lay As TGIS_LayerVector = CType(V.Get(NomeLayer(4)), TGIS_LayerVector)
+        Dim Lnk As TGIS_Shape = Lay.CreateShape(TGIS_ShapeType.Arc)
+        Lnk.AddPart()
+        Lnk.AddPoint(TGIS_Utils.GisPoint(0, 0))
+        Lnk.AddPoint(TGIS_Utils.GisPoint(1000, 0))
+        Lnk.SetField("Nome", "L1")
+        Lnk.SetField("ComprCalc", 1.0)
+        Lay.SaveAll()
+
+        Using F As New frmDadLnk With {.Shp = Lnk}
+            SemAvisos(Function()
+                          F.Show()
+                          ' The template's defaults: class 2, and the "Manual" K2 formula, whose coefficient is typed.
+                          Assert.Equal("Classe 2", F.sprCarac.Sheets(0).Cells(6, 0).Text)
+                          Assert.False(F.sprDboOd.Sheets(0).Cells(3, 0).Locked)
+                          F.TxtQref.Text = "2.5"
+                          F.sprColiFosf.Sheets(0).Cells(0, 0).Value = 0.8
+                          F.botOk.PerformClick()
+                          F.Close()
+                          Return Nothing
+                      End Function)
+        End Using
+        Lay.SaveAll()
+        Assert.Equal(2.5, CDbl(BancoDeTeste.Valor(Work, "SELECT Qref FROM Tk_Link_FEA")))
+        Assert.Equal(0.8F, CSng(BancoDeTeste.Valor(Work, "SELECT Qual_CoefColi FROM Tk_Link_FEA")))
+        Assert.Equal(0L, CLng(BancoDeTeste.Valor(Work, "SELECT COUNT(*) FROM Aloca_ResulLnk")))
+    End Sub
+
+    <Fact>
     Public Sub SalvaProjeto_ReabrirDevolveTkGEARede()
         Dim Original As String = BancoDeTeste.Novo(Path.Combine(Pasta, "Original.OutLSDB"))
         Dim Salvo As String = Path.Combine(Pasta, "Salvo.OutLSDB")
