@@ -102,6 +102,29 @@ Public Class ProjetoTests
     End Sub
 
     <Fact>
+    Public Sub ApagaLinks_TiraOsLinksQueComecamOuTerminamNoNo()
+        Using F As New frmPrincipal
+            SemAvisos(Function()
+                          F.Show()
+                          Return Nothing
+                      End Function)
+            Dim Lay As TGIS_LayerVector = CType(F.GIS.Get(NomeLayer(4)), TGIS_LayerVector)
+            For Each Par As Integer() In {New Integer() {1, 2}, New Integer() {2, 3}, New Integer() {3, 4}}
+                Dim Lnk As TGIS_Shape = Lay.CreateShape(TGIS_ShapeType.Arc)
+                Lnk.AddPart()
+                Lnk.AddPoint(TGIS_Utils.GisPoint(Par(0), 0))
+                Lnk.AddPoint(TGIS_Utils.GisPoint(Par(1), 0))
+                Lnk.SetField("Nome", "L" & Par(0))
+                Lnk.SetField("NoIni", Par(0))
+                Lnk.SetField("NoFim", Par(1))
+            Next
+            Lay.SaveAll()
+            SemAvisos(Function() Chama(F, "ApagaLinks", 2))
+            Assert.Equal("3-4", CStr(BancoDeTeste.Valor(Work, "SELECT group_concat(NoIni || '-' || NoFim) FROM Tk_Link_FEA")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SalvaProjeto_ReabrirDevolveTkGEARede()
         Dim Original As String = BancoDeTeste.Novo(Path.Combine(Pasta, "Original.OutLSDB"))
         Dim Salvo As String = Path.Combine(Pasta, "Salvo.OutLSDB")
