@@ -401,6 +401,8 @@ Public Class Aloca_MdRotinasEvol
     ''' flagPrecisaSalvar are set only when both steps succeed.
     ''' </summary>
     Private Sub bgWorkerFinalizou(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
+        ' After Parar, CalculaAloca has already closed Fr and given up the run.
+        If Fr Is Nothing Then Exit Sub
         Fr.LblCalc.Text = "Fim da otimização..."
         Fr.Refresh()
 

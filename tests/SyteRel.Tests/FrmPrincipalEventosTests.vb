@@ -207,6 +207,46 @@ Public Class FrmPrincipalEventosTests
         Assert.Equal(TGIS_ViewerMode.Select, F.GIS.Mode)
     End Sub
 
+    ''' Calcular with the evolutive engine shows its progress window, whose Parar stops the run: no results.
+    <Fact>
+    Public Sub CalculoEvolutivo_PararInterrompeSemResultados()
+        BancoDeTeste.Executa(WorkBco,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 5)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D2', 2, 3, 4, 1)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0)")
+        Tk_G.FlagUsaOFK = False
+        Tk_G.DE_MaxGen = Integer.MaxValue
+        ' Parar is clicked once; a window still open on the next tick means it did not stop, and the
+        ' run is then ended another way so the test does not wait for ever.
+        Dim Parou, Continuou As Boolean
+        Dim T As New Windows.Forms.Timer With {.Interval = 500}
+        AddHandler T.Tick, Sub()
+                               Dim Fr As frmCalculoEvol = Application.OpenForms.OfType(Of frmCalculoEvol)().FirstOrDefault()
+                               If Fr Is Nothing Then Return
+                               If Parou Then
+                                   Continuou = True
+                                   Fr.bgWorker.CancelAsync()
+                               Else
+                                   Parou = True
+                                   Fr.botParar.PerformClick()
+                               End If
+                           End Sub
+        T.Start()
+        Dialogos(Sub(D) Avisos.Add(D.Text), AddressOf F.MenuAcquaCalc.PerformClick)
+        For I As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+        T.Dispose()
+
+        Assert.True(Parou)
+        Assert.False(Continuou)
+        Assert.Empty(Avisos)
+        Assert.Empty(Application.OpenForms.OfType(Of frmCalculoEvol)())
+        Assert.False(Tk_G.TemResulAloca)
+        Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
+
     ''' Closing with unsaved changes asks first: Cancel keeps the window, No closes the project and it.
     <Fact>
     Public Sub Fechar_ComMudancasPerguntaECancelaMantemAJanela()
