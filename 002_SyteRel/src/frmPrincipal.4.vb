@@ -28,7 +28,6 @@ Partial Public Class frmPrincipal
         ' The designer leaves both controls without a viewer.
         GisLegenda.GIS_Viewer = GIS
         GisScale.GIS_Viewer = GIS
-        DefUsu.NomeLay = ""
 
         ' The minimap shows the visible part of the main map as a rectangle (MiniShp) and its
         ' outline (MiniShpo); MiniMapRefresh and GisM_MouseMove move their points.
