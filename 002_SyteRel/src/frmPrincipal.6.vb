@@ -94,7 +94,7 @@ Partial Public Class frmPrincipal
                         Dim GeoNew As TGIS_ShapePolygon
                         Dim ext As TGIS_Extent
                         Dim ef As System.Collections.IEnumerator
-                        Dim ptArea As New TGIS_Point
+                        Dim ptArea As TGIS_Point
                         ef = ArrayShapes.GetEnumerator
                         TracaArea(ptArea)
                         ' Each captured polygon that is still selected is deselected and unioned

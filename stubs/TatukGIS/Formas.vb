@@ -131,8 +131,8 @@ Namespace TatukGIS.NDK
             If E.Vazio Then Exit Sub
             Dim Dx = pt.X - (E.XMin + E.XMax) / 2, Dy = pt.Y - (E.YMin + E.YMax) / 2
             For Each Parte In Partes
-                For Each P In Parte
-                    P.X += Dx : P.Y += Dy
+                For I = 0 To Parte.Count - 1
+                    Parte(I) = New TGIS_Point(Parte(I).X + Dx, Parte(I).Y + Dy)
                 Next
             Next
             MudouGeometria()

@@ -104,18 +104,16 @@ Namespace TatukGIS.NDK
         Difference
     End Enum
 
-    Public Class TGIS_Point
+    ''' <summary>A value, as the program reads it: an unassigned point is (0,0).</summary>
+    Public Structure TGIS_Point
         Public X As Double
         Public Y As Double
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(x As Double, y As Double)
             Me.X = x
             Me.Y = y
         End Sub
-    End Class
+    End Structure
 
     Public Class TGIS_Extent
         Public XMin As Double

@@ -319,8 +319,8 @@ Namespace TatukGIS.NDK
                 Next
                 For Each R In Rotulos
                     Dim Valor = R.Item1.GetField(R.Item2.Labels.Field)
+                    If Valor Is Nothing OrElse R.Item1.Geometria().IsEmpty Then Continue For
                     Dim C = R.Item1.Centroid()
-                    If Valor Is Nothing OrElse C Is Nothing Then Continue For
                     Dim P = MapToScreen(C.X, C.Y)
                     Dim Tam = g.MeasureString(CStr(Valor), Font)
                     Dim Caixa As New RectangleF(P.X - Tam.Width / 2, P.Y - Tam.Height - 4, Tam.Width, Tam.Height)
@@ -436,9 +436,7 @@ Namespace TatukGIS.NDK
                         Invalidate()
                     Case TGIS_ViewerMode.Edit
                         If mVertice >= 0 Then
-                            Dim P = ScreenToMap(e.Location)
-                            Dim V = Editor.Forma.Partes(Editor.Parte)(mVertice)
-                            V.X = P.X : V.Y = P.Y
+                            Editor.Forma.Partes(Editor.Parte)(mVertice) = ScreenToMap(e.Location)
                             Invalidate()
                         End If
                 End Select
@@ -465,7 +463,8 @@ Namespace TatukGIS.NDK
                         End If
                     Case TGIS_ViewerMode.Edit
                         If mVertice >= 0 Then
-                            Encaixa(Editor.Forma.Partes(Editor.Parte)(mVertice))
+                            Dim Parte = Editor.Forma.Partes(Editor.Parte)
+                            Parte(mVertice) = Encaixa(Parte(mVertice), Parte)
                             Editor.Forma.MudouGeometria()
                             Invalidate()
                         End If
@@ -475,19 +474,22 @@ Namespace TatukGIS.NDK
             MyBase.OnMouseUp(e)
         End Sub
 
-        ''' <summary>Moves pt onto the nearest vertex of the editor's SnapLayer within 8 pixels.</summary>
-        Private Sub Encaixa(pt As TGIS_Point)
-            If Editor.SnapLayer Is Nothing Then Exit Sub
-            Dim Melhor As TGIS_Point = Nothing, MelhorD = 8 / mZoom
+        ''' <summary>pt moved onto the nearest vertex of the editor's SnapLayer within 8 pixels
+        ''' (vertices of its own part left out).</summary>
+        Private Function Encaixa(pt As TGIS_Point, Propria As List(Of TGIS_Point)) As TGIS_Point
+            If Editor.SnapLayer Is Nothing Then Return pt
+            Dim Melhor = pt, MelhorD = 8 / mZoom
             For Each S In Editor.SnapLayer.Formas
-                For Each P In S.Partes.SelectMany(Function(x) x)
-                    If P Is pt Then Continue For
-                    Dim D = Math.Sqrt((P.X - pt.X) ^ 2 + (P.Y - pt.Y) ^ 2)
-                    If D <= MelhorD Then Melhor = P : MelhorD = D
+                For Each Parte In S.Partes
+                    If Parte Is Propria Then Continue For
+                    For Each P In Parte
+                        Dim D = Math.Sqrt((P.X - pt.X) ^ 2 + (P.Y - pt.Y) ^ 2)
+                        If D <= MelhorD Then Melhor = P : MelhorD = D
+                    Next
                 Next
             Next
-            If Melhor IsNot Nothing Then pt.X = Melhor.X : pt.Y = Melhor.Y
-        End Sub
+            Return Melhor
+        End Function
 
         Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
             RaiseEvent KeyPressEx(Me, e)
