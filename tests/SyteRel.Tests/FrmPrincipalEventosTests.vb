@@ -10,49 +10,7 @@ Imports Xunit
 ''' as a user would.
 ''' </summary>
 Public Class FrmPrincipalEventosTests
-    Implements IDisposable
-
-    Private ReadOnly Pasta As String = Path.Combine(Path.GetTempPath(), "SyteRel_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly F As frmPrincipal
-    Private ReadOnly Avisos As New List(Of String)
-
-    Public Sub New()
-        Directory.CreateDirectory(Pasta)
-        BancoDeTeste.Novo(Path.Combine(Pasta, BcoVazio))
-        PathBancos = Pasta & Path.DirectorySeparatorChar
-        WorkPath = Pasta & Path.DirectorySeparatorChar
-        WorkBco = Path.Combine(Pasta, "Work.OutLSDB")
-        CnxString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & WorkBco
-        flagPrecisaSalvar = False
-        F = Global.SyteRel.My.MyProject.Forms.frmPrincipal
-        F.Show()
-        Application.DoEvents()
-        ' 1 map unit a pixel, the map origin in the middle of the window.
-        F.GIS.VisibleExtent = TGIS_Utils.GisExtent(-100, -100, 100, 100)
-        F.GIS.Zoom = 1
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        flagPrecisaSalvar = False
-        If Not F.IsDisposed Then Dialogos(Sub(D) D.DialogResult = DialogResult.No, AddressOf F.Close)
-        Directory.Delete(Pasta, True)
-    End Sub
-
-    ''' Runs Acao while a timer hands every modal window that opens to Responde.
-    Private Sub Dialogos(ByVal Responde As Action(Of Form), ByVal Acao As Action)
-        Dim T As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler T.Tick, Sub()
-                               For Each D As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X.Modal AndAlso X.Visible).ToList()
-                                   Responde(D)
-                               Next
-                           End Sub
-        T.Start()
-        Try
-            Acao()
-        Finally
-            T.Dispose()
-        End Try
-    End Sub
+    Inherits JanelaPrincipalTeste
 
     ''' Answers the name prompt of SalvaAreaLimite; any other window is noted and closed.
     Private Sub DaNome(ByVal Nome As String, ByVal D As Form)
@@ -63,14 +21,6 @@ Public Class FrmPrincipalEventosTests
             Avisos.Add(D.Text)
             D.Close()
         End If
-    End Sub
-
-    ''' A press and release on the map at a point of the map (1 map unit a pixel, all points shifted alike).
-    Private Sub Clique(ByVal X As Integer, ByVal Y As Integer, Optional ByVal Botao As MouseButtons = MouseButtons.Left)
-        Dim E As New MouseEventArgs(Botao, 1, F.GIS.ClientSize.Width \ 2 + X, F.GIS.ClientSize.Height \ 2 - Y, 0)
-        For Each Nome As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(Nome, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.GIS, {E})
-        Next
     End Sub
 
     ''' Área Limite ▸ Desenha, then the square (X0,Y0)-(X1,Y1) clicked on the map and closed by the right button.
@@ -85,19 +35,6 @@ Public Class FrmPrincipalEventosTests
         Return CType(Lay.GetShape(Lay.GetLastUid), TGIS_ShapePolygon)
     End Function
 
-    ''' A layer of shapes of one type, one shape for each list of points, on the map.
-    Private Function Camada(ByVal Nome As String, ByVal Tipo As TGIS_ShapeType, ByVal ParamArray Formas()() As Double) As TGIS_LayerVector
-        Dim Lay As New TGIS_LayerVector With {.Name = Nome}
-        F.GIS.Add(Lay)
-        For Each Pts As Double() In Formas
-            Dim S As TGIS_Shape = Lay.CreateShape(Tipo)
-            S.AddPart()
-            For I As Integer = 0 To Pts.Length - 1 Step 2
-                S.AddPoint(TGIS_Utils.GisPoint(Pts(I), Pts(I + 1)))
-            Next
-        Next
-        Return Lay
-    End Function
 
     <Fact>
     Public Sub AreaLimite_DesenhadaESalvaFicaNoBanco()
