@@ -1,0 +1,90 @@
+Imports System.IO
+Imports SyteRel.Comum
+Imports Xunit
+
+''' <summary>
+''' "Calcular" with the "Sim. Qual." toggle pushed: the allocation (Out-of-Kilter engine, whose
+''' NetFlowV5.exe runs beside the test host) and then the water-quality simulation
+''' (Qual_modRotinas.CalculaQual) on its flows, from the main window on a saved project.
+''' </summary>
+Public Class QualidadeTests
+    Inherits JanelaPrincipalTeste
+    Implements IDisposable
+
+    Private ReadOnly PastaExe As String = Path.GetDirectoryName(Application.ExecutablePath)
+
+    Public Sub New()
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetFlowV5.exe"), Path.Combine(PastaExe, "NetFlowV5.exe"), True)
+        NomeBcoAcqua = Path.Combine(Pasta, "Projeto.OutLSDB")
+        ' R1 (Qreg 3, 1000 coliforms) -> N2, which discharges 1 m3/s of 5000 treated at 50 % ->
+        ' D3 (1 m3/s) -> N4. Every link is 8.64 km at 0.1 m/s, one day, decaying at 1/day at 20 °C.
+        BancoDeTeste.Executa(WorkBco,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg, Qual_ConcColi, Qual_ConcTemp) VALUES (1, 'R1', 1, 2, 3, 1000, 20)",
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo, Lanc, Qual_ConcColi, Qual_TratColi, Qual_ConcTemp) VALUES " &
+                "(1, 'N2', 2, 1, 1, 5000, 50, 20), (2, 'N4', 4, 1, 0, 0, 0, 0)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D3', 3, 3, 1, 1)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, ComprCalc, Qual_Base, Qual_Veloc, Qual_CoefColi) VALUES " &
+                "(1, 'L1', 1, 2, 8.64, 10, 0.1, 1), (2, 'L2', 2, 3, 8.64, 10, 0.1, 1), (3, 'L3', 3, 4, 8.64, 10, 0.1, 1)")
+        Tk_G.Qual_CalcVeloc = False
+        F.botSimulaQual.Pushed = True
+    End Sub
+
+    Public Shadows Sub Dispose() Implements IDisposable.Dispose
+        For Each Arq As String In {"NetFlowV5.exe", "TesteMls.mls", "TesteOut.out", "ExecErro.xxx", "FimCalc.out", "Projeto.mls", "Projeto.out"}
+            File.Delete(Path.Combine(PastaExe, Arq))
+        Next
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub Calcular()
+        Dialogos(Sub(D)
+                     Avisos.Add(D.Text) : D.Close()
+                 End Sub, AddressOf F.MenuAcquaCalc.PerformClick)
+    End Sub
+
+    Private Function Lnk(ByVal Campo As String, ByVal NumLnk As Integer) As Double
+        Return CDbl(BancoDeTeste.Valor(WorkBco, "SELECT " & Campo & " FROM Qual_ResulLnk WHERE NumLnk = " & NumLnk))
+    End Function
+
+    <Fact>
+    Public Sub Calcular_MisturaOLancamentoTratadoEDecaiAoLongoDosLinks()
+        Tk_G.Qual_CalcColi = True
+        Calcular()
+
+        Assert.Equal({"Resumo Resultados"}, Avisos)
+        Assert.True(Tk_G.TemResulQual)
+        Dim Fim1 As Double = 1000 * Math.Exp(-1)
+        Assert.Equal(1000, Lnk("ConcColiIni", 1), 1)
+        Assert.Equal(Fim1, Lnk("ConcColiFim", 1), 1)
+        ' 3 m3/s from L1 and 1 m3/s at 2500 after treatment.
+        Dim Ini2 As Double = (3 * Fim1 + 2500) / 4
+        Assert.Equal(Ini2, Lnk("ConcColiIni", 2), 1)
+        Assert.Equal(Ini2 * Math.Exp(-1), Lnk("ConcColiFim", 2), 1)
+        Assert.Equal(Ini2 * Math.Exp(-2), Lnk("ConcColiFim", 3), 1)
+        Assert.Equal(0.1, Lnk("V", 3), 4)
+        Assert.Equal(2500.0, CDbl(BancoDeTeste.Valor(WorkBco, "SELECT ConcColi FROM Qual_ResulPto WHERE NumPto = 2")), 1)
+        ' Saved with the project.
+        Assert.Equal(4L, BancoDeTeste.Valor(NomeBcoAcqua, "SELECT COUNT(*) FROM Qual_ResulPto"))
+    End Sub
+
+    <Fact>
+    Public Sub Calcular_SemVariavelEscolhidaAvisaENaoSimula()
+        Calcular()
+
+        Assert.Equal({"Resumo Resultados", "Aviso"}, Avisos)
+        Assert.True(Tk_G.TemResulAloca)
+        Assert.False(Tk_G.TemResulQual)
+        Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Qual_ResulLnk"))
+    End Sub
+
+    <Fact>
+    Public Sub Calcular_LinkSemVelocidadeAvisaENaoSimula()
+        Tk_G.Qual_CalcColi = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Link_FEA SET Qual_Veloc = 0 WHERE UID = 2")
+        Calcular()
+
+        Assert.Equal({"Resumo Resultados", "Aviso"}, Avisos)
+        Assert.False(Tk_G.TemResulQual)
+        Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Qual_ResulLnk"))
+    End Sub
+End Class
