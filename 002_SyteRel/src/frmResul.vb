@@ -826,7 +826,7 @@ Public Class frmResul
             End With
 
             With FpSpreadResulResum.Sheets(0)
-                .Cells(0, 1).Value = FpSpreadResulDem.Sheets(0).RowCount - 1
+                .Cells(0, 1).Value = FpSpreadResulDem.Sheets(0).RowCount
                 .Cells(1, 1).Value = NumDeficit
                 .Cells(2, 1).Value = Def50
                 .Cells(3, 1).Value = Def20

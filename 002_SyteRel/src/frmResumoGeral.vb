@@ -274,7 +274,7 @@ Public Class frmResumoGeral
 
             ' Row order here must match the labels set in MontaFpSpreadResul for Qual 5.
             With FpSpreadResulResum.Sheets(0)
-                .Cells(0, 1).Value = SpreadDem.Sheets(0).RowCount - 1
+                .Cells(0, 1).Value = SpreadDem.Sheets(0).RowCount
                 .Cells(1, 1).Value = TotalFalta
                 .Cells(2, 1).Value = Deficit50
                 .Cells(3, 1).Value = Deficit20

@@ -3,6 +3,22 @@ Imports System.IO
 Imports SyteRel.Comum
 Imports Xunit
 
+''' <summary>A network the calculation tests share.</summary>
+Friend Module RedesDeTeste
+    ' R1 (Qreg 5) -> N2 -> D3 (4 m3/s, priority 5) -> D4 (4 m3/s, priority 1) -> N5; link 2 brings 0.5 of
+    ' its own into D3. 5.5 m3/s for 8 of demand: D4, the higher priority though downstream, is served first.
+    Friend Sub Rede(ByVal Arq As String, ByVal LancD4 As Double)
+        BancoDeTeste.Executa(Arq,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 5)",
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1), (2, 'N5', 5, 1)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D3', 3, 3, 4, 5)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior, Lanc, PtoLanc) VALUES (2, 'D4', 4, 3, 4, 1, " &
+                LancD4.ToString(CultureInfo.InvariantCulture) & ", 2)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 3, 0.5), " &
+                "(3, 'L3', 3, 4, 0), (4, 'L4', 4, 5, 0)")
+    End Sub
+End Module
+
 ''' <summary>
 ''' "Calcular" with the Out-of-Kilter engine (Aloca_MdRotinas.CalculaAloca) end to end: network file,
 ''' NetFlowV5.exe, results file and results tables. The program runs NetFlowV5.exe and writes its files
@@ -53,17 +69,8 @@ Public Class CalculaAlocaTests
         Return R
     End Function
 
-    ' R1 (Qreg 5) -> N2 -> D3 (4 m3/s, priority 5) -> D4 (4 m3/s, priority 1) -> N5; link 2 brings 0.5 of
-    ' its own into D3. 5.5 m3/s for 8 of demand: D4, the higher priority though downstream, is served first.
     Private Sub Rede(ByVal LancD4 As Double)
-        BancoDeTeste.Executa(Arq,
-            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 5)",
-            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1), (2, 'N5', 5, 1)",
-            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D3', 3, 3, 4, 5)",
-            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior, Lanc, PtoLanc) VALUES (2, 'D4', 4, 3, 4, 1, " &
-                LancD4.ToString(CultureInfo.InvariantCulture) & ", 2)",
-            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 3, 0.5), " &
-                "(3, 'L3', 3, 4, 0), (4, 'L4', 4, 5, 0)")
+        RedesDeTeste.Rede(Arq, LancD4)
     End Sub
 
     <Fact>

@@ -3,11 +3,10 @@ Imports SyteRel.Comum
 Imports Xunit
 
 ''' <summary>
-''' "Calcular" with the "Sim. Qual." toggle pushed: the allocation (Out-of-Kilter engine, whose
-''' NetFlowV5.exe runs beside the test host) and then the water-quality simulation
-''' (Qual_modRotinas.CalculaQual) on its flows, from the main window on a saved project.
+''' The main window on a saved project, where "Calcular" runs the allocation with the
+''' Out-of-Kilter engine, whose NetFlowV5.exe runs beside the test host.
 ''' </summary>
-Public Class QualidadeTests
+Public MustInherit Class CalculoTeste
     Inherits JanelaPrincipalTeste
     Implements IDisposable
 
@@ -16,6 +15,33 @@ Public Class QualidadeTests
     Public Sub New()
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetFlowV5.exe"), Path.Combine(PastaExe, "NetFlowV5.exe"), True)
         NomeBcoAcqua = Path.Combine(Pasta, "Projeto.OutLSDB")
+    End Sub
+
+    Public Shadows Sub Dispose() Implements IDisposable.Dispose
+        For Each Arq As String In {"NetFlowV5.exe", "TesteMls.mls", "TesteOut.out", "ExecErro.xxx", "FimCalc.out", "Projeto.mls", "Projeto.out"}
+            File.Delete(Path.Combine(PastaExe, Arq))
+        Next
+        MyBase.Dispose()
+    End Sub
+
+    ''' Modelo ▸ Calcular; every modal window it opens is noted, handed to Responde and closed.
+    Protected Sub Calcular(Optional ByVal Responde As Action(Of Form) = Nothing)
+        Dialogos(Sub(D)
+                     Avisos.Add(D.Text)
+                     If Responde IsNot Nothing Then Responde(D)
+                     D.Close()
+                 End Sub, AddressOf F.MenuAcquaCalc.PerformClick)
+    End Sub
+End Class
+
+''' <summary>
+''' "Calcular" with the "Sim. Qual." toggle pushed: the allocation and then the water-quality
+''' simulation (Qual_modRotinas.CalculaQual) on its flows.
+''' </summary>
+Public Class QualidadeTests
+    Inherits CalculoTeste
+
+    Public Sub New()
         ' R1 (Qreg 3, 1000 coliforms) -> N2, which discharges 1 m3/s of 5000 treated at 50 % ->
         ' D3 (1 m3/s) -> N4. Every link is 8.64 km at 0.1 m/s, one day, decaying at 1/day at 20 °C.
         BancoDeTeste.Executa(WorkBco,
@@ -27,19 +53,6 @@ Public Class QualidadeTests
                 "(1, 'L1', 1, 2, 8.64, 10, 0.1, 1), (2, 'L2', 2, 3, 8.64, 10, 0.1, 1), (3, 'L3', 3, 4, 8.64, 10, 0.1, 1)")
         Tk_G.Qual_CalcVeloc = False
         F.botSimulaQual.Pushed = True
-    End Sub
-
-    Public Shadows Sub Dispose() Implements IDisposable.Dispose
-        For Each Arq As String In {"NetFlowV5.exe", "TesteMls.mls", "TesteOut.out", "ExecErro.xxx", "FimCalc.out", "Projeto.mls", "Projeto.out"}
-            File.Delete(Path.Combine(PastaExe, Arq))
-        Next
-        MyBase.Dispose()
-    End Sub
-
-    Private Sub Calcular()
-        Dialogos(Sub(D)
-                     Avisos.Add(D.Text) : D.Close()
-                 End Sub, AddressOf F.MenuAcquaCalc.PerformClick)
     End Sub
 
     Private Function Lnk(ByVal Campo As String, ByVal NumLnk As Integer) As Double
