@@ -26,4 +26,37 @@ Public Class ResultadosTests
         Assert.Equal({"Resumo Resultados"}, Avisos)
         Assert.Equal(New Double() {2, 1, 1, 1, 8, 5.5, 4, 1}, Resumo.Select(Function(V) Math.Round(V, 4)))
     End Sub
+
+    ' D4 returns half of what it takes to N2; with coliforms simulated on every link.
+    <Fact>
+    Public Sub Resultados_MostraAlocacaoEQualidadeEFiltraAsDemandasComFalha()
+        RedesDeTeste.Rede(WorkBco, 2)
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcColi = 1000, Qual_ConcTemp = 20",
+                             "UPDATE Tk_Link_FEA SET ComprCalc = 8.64, Qual_Base = 10, Qual_Veloc = 0.1, Qual_CoefColi = 1")
+        Tk_G.Qual_CalcVeloc = False
+        Tk_G.Qual_CalcColi = True
+        F.botSimulaQual.Pushed = True
+        Calcular()
+        Dialogos(Sub(D)
+                     Avisos.Add(D.Text) : D.Close()
+                 End Sub, AddressOf F.MenuAcquaResul.PerformClick)
+
+        Assert.Equal({"Resumo Resultados"}, Avisos)
+        Dim R As frmResul = F.OwnedForms.OfType(Of frmResul)().Single()
+        Assert.True(R.Visible)
+        Dim Dem As SheetView = R.FpSpreadResulDem.Sheets(0)
+        Assert.Equal(New Object() {"D3", "-----", "D4", "N2"}, {Dem.Cells(0, 0).Value, Dem.Cells(0, 8).Value, Dem.Cells(1, 0).Value, Dem.Cells(1, 8).Value})
+        Assert.Equal(0.5, CDbl(Dem.Cells(0, 10).Value), 4)
+        Assert.Equal(0.0, CDbl(Dem.Cells(1, 10).Value))
+        Dim Lnk As SheetView = R.FpSpreadResulLnkQ.Sheets(0)
+        Assert.Equal("Fim: Coliformes (N/100ml)", Lnk.ColumnHeader.Cells(0, 6).Text)
+        Assert.Equal("L1", Lnk.Cells(0, 0).Value)
+        Assert.Equal(1000, CDbl(Lnk.Cells(0, 5).Value), 2)
+        Assert.Equal(1000 * Math.Exp(-1), CDbl(Lnk.Cells(0, 6).Value), 2)
+
+        R.RBtnDemCom.PerformClick()
+        Assert.True(Dem.Rows(0).Visible)
+        Assert.False(Dem.Rows(1).Visible)
+        R.Close()
+    End Sub
 End Class
