@@ -656,9 +656,10 @@ Public Class Aloca_MdRotinasEvol
                             SomaQnatRef = SomaQnatRef + de.vMelhor(MatrizProblema(idLnk).ArrayLinkAdd(idx).idEvol)
                         Next
                         SomaQnatRef = SomaQnatRef + MatrizProblema(idLnk).Node.Qnat
-                        ' Deficit counts supply, Qnat and Qreg against demand: Dem 10, supply
-                        ' 5, Qnat 2 and Qreg 0 give 3.
-                        .Deficit = .Demanda - de.vMelhor(MatrizProblema(idLnk).Node.idEvol) - MatrizProblema(idLnk).Node.Qnat - MatrizProblema(idLnk).Node.Qreg
+                        ' Deficit counts supply and Qreg against demand: Dem 10, supply 5 and
+                        ' Qreg 0 give 5. The supply already includes Qnat (the node balance in
+                        ' FO), so Qnat is not taken off again.
+                        .Deficit = .Demanda - de.vMelhor(MatrizProblema(idLnk).Node.idEvol) - MatrizProblema(idLnk).Node.Qreg
                         .VazNat = MatrizProblema(idLnk).Node.Qnat
                         .VazAflu = SomaQnatRef
                         ' What passes on is inflow plus Qnat minus supply: 6 + 2 − 5 = 3.

@@ -121,15 +121,16 @@ Public Class CalculaAlocaEvolTests
             .ToDictionary(Function(P) CInt(P.Split("="c)(0)), Function(P) Double.Parse(P.Split("="c)(1), Globalization.CultureInfo.InvariantCulture))
     End Function
 
-    ' R1 (Qreg 5) -> N2 -> D3 (4 m3/s) -> D4 (2 m3/s). The engine weighs each demand's squared
-    ' relative deficit alike, so 5 of 6 are shared as 3.2 and 1.8 (deficits 0.8 and 0.2).
+    ' R1 (Qreg 5) -> N2 -> D3 (4 m3/s) -> D4 (2 m3/s); link 2 brings 0.5 of its own into D3. The
+    ' engine weighs each demand's squared relative deficit alike, so 5.5 of 6 are shared as 3.6
+    ' and 1.9 (deficits 0.4 and 0.1).
     <Fact>
     Public Sub Calcular_RepartePelosDeficitsRelativosEGravaOsResultados()
         BancoDeTeste.Executa(WorkBco,
             "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 5)",
             "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1)",
             "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D3', 3, 3, 4, 1), (2, 'D4', 4, 3, 2, 1)",
-            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 3, 0), (3, 'L3', 3, 4, 0)")
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 3, 0.5), (3, 'L3', 3, 4, 0)")
         NomeBcoAcqua = Path.Combine(Pasta, "Projeto.OutLSDB")
         Tk_G.FlagUsaOFK = False
         Tk_G.DE_AutoPopSize = False
@@ -144,13 +145,13 @@ Public Class CalculaAlocaEvolTests
         Assert.True(Tk_G.TemResulAloca)
         Assert.True(F.MenuAcquaResul.Enabled)
         Dim Deficit = Coluna("SELECT Dem AS Chave, Deficit AS Valor FROM Aloca_ResulDem")
-        Assert.Equal(0.8, Deficit(3), 2)
-        Assert.Equal(0.2, Deficit(4), 2)
+        Assert.Equal(0.4, Deficit(3), 2)
+        Assert.Equal(0.1, Deficit(4), 2)
         Dim Vazao = Coluna("SELECT Lnk AS Chave, VazOtima AS Valor FROM Aloca_ResulLnk")
         Assert.Equal(5, Vazao(1), 2)
         Assert.Equal(5, Vazao(2), 2)
-        Assert.Equal(1.8, Vazao(3), 2)
-        Assert.Equal(0.1, CDbl(BancoDeTeste.Valor(WorkBco, "SELECT Falha FROM Tk_Dem_FEA WHERE NumPonto = 4")), 2)
+        Assert.Equal(1.9, Vazao(3), 2)
+        Assert.Equal(0.05, CDbl(BancoDeTeste.Valor(WorkBco, "SELECT Falha FROM Tk_Dem_FEA WHERE NumPonto = 4")), 2)
         ' The project was saved with its results.
         Assert.Equal(2L, BancoDeTeste.Valor(NomeBcoAcqua, "SELECT COUNT(*) FROM Aloca_ResulDem"))
     End Sub
