@@ -33,7 +33,7 @@ Namespace Global.System.Data.OleDb
             Dim Sql As String = Regex.Replace(CommandText, "^\s*DELETE\s+\*\s+FROM\b", "DELETE FROM", RegexOptions.IgnoreCase)
             Sql = Regex.Replace(Sql, "'[^']*'|""[^""]*""|\[[^\]]*\]|\?|@\w+",
                 Function(m As Match) As String
-                    If m.Value <> "?" AndAlso Not m.Value.StartsWith("@") Then Return m.Value
+                    If m.Value <> "?" AndAlso Not m.Value.StartsWith("@") Then Return Numero(m.Value)
                     Dim i As Integer = If(m.Value = "?", -1, Marcas.FindIndex(Function(x) String.Equals(x, m.Value, StringComparison.OrdinalIgnoreCase)))
                     If i < 0 Then
                         Marcas.Add(m.Value)
@@ -46,6 +46,16 @@ Namespace Global.System.Data.OleDb
                 Cmd.Parameters.AddWithValue("@p" & i, Parameters(i).Value)
             Next
             Return Cmd
+        End Function
+
+        ''' <summary>
+        ''' Jet reads a quoted number written in the user's format ('0,5' under a decimal comma) as that
+        ''' number; SQLite would keep the text, so it becomes a plain SQL number.
+        ''' </summary>
+        Private Shared Function Numero(Literal As String) As String
+            Dim Sep As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            If Sep = "." OrElse Not Regex.IsMatch(Literal, "^'-?\d+" & Regex.Escape(Sep) & "\d+'$") Then Return Literal
+            Return Literal.Trim("'"c).Replace(Sep, ".")
         End Function
 
         Public Function ExecuteNonQuery() As Integer

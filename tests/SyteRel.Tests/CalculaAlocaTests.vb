@@ -32,7 +32,11 @@ Public Class CalculaAlocaTests
     Private ReadOnly Pasta As String = Path.GetDirectoryName(Application.ExecutablePath)
     Private ReadOnly Avisos As New List(Of String)
 
+    Private ReadOnly Cultura As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
     Public Sub New()
+        ' The users' culture: numbers the program writes into its SQL as text carry a decimal comma.
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetFlowV5.exe"), Path.Combine(Pasta, "NetFlowV5.exe"), True)
         WorkBco = Arq
         CnxString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Arq
@@ -40,6 +44,7 @@ Public Class CalculaAlocaTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = Cultura
         Dim Topo As String = Path.GetFileNameWithoutExtension(Arq)
         For Each F As String In {"NetFlowV5.exe", "TesteMls.mls", "TesteOut.out", "ExecErro.xxx", "FimCalc.out", Topo & ".mls", Topo & ".out"}
             File.Delete(Path.Combine(Pasta, F))
