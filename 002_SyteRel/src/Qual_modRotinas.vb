@@ -866,7 +866,7 @@ Module Qual_modRotinas
 
                         If EhRes(NoIni) Then
                             'Se o nó de montante é reservatório, aplica a aeração ao déficit do reservatório:
-                            DefMont = PtoOD(NoIni) - ODSatMont
+                            DefMont = ODSatMont - PtoOD(NoIni)
                             If DefMont < 0 Then
                                 DefMont = 0
                             End If
@@ -929,11 +929,11 @@ Module Qual_modRotinas
                         If LnkOD(UIDLink, 1) >= 1 Then
                             SomaNitro = LnkNitro(UIDLink, 1) + LnkAmonia(UIDLink, 1)
                         End If
-                        ' Deficit(1) is taken against the link saturation at its start
+                        ' Deficit(1) is taken from the (aerated) start DO against the link saturation at its start
                         ' temperature. Deficit(2) is the end deficit. In order, the terms are
                         ' reaeration of the start deficit, carbonaceous demand, sediment demand,
                         ' the photosynthesis terms, and nitrogenous demand.
-                        Deficit(1) = ODSat(UIDLink) - PtoOD(NoIni)
+                        Deficit(1) = ODSat(UIDLink) - LnkOD(UIDLink, 1)
                         Deficit(2) = Deficit(1) * Exp(-K2T * ComprCalcKm * 1000 / (Veloc(UIDLink) * 86400)) + _
                             K1(UIDLink) * LnkDBO(UIDLink, 1) / (K2T - KrDBO(UIDLink)) * _
                             (Exp(-KrDBO(UIDLink) * ComprCalcKm * 1000 / (Veloc(UIDLink) * 86400)) - Exp(-K2T * ComprCalcKm * 1000 / (Veloc(UIDLink) * 86400))) + _

@@ -100,4 +100,22 @@ Public Class QualidadeTests
         Assert.False(Tk_G.TemResulQual)
         Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Qual_ResulLnk"))
     End Sub
+
+    ' OD and DBO from R1 (5 and 10 mg/l), which aerates half its deficit: L1 starts there and
+    ' follows Streeter-Phelps over its day (K2 0.5; Kd 0.49, taken off 0.5 as it equals K2; Ks 0.5).
+    <Fact>
+    Public Sub Calcular_ODDoReservatorioAeradoSegueStreeterPhelps()
+        Tk_G.Qual_CalcDBO = True
+        Tk_G.Qual_CalcOD = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcOD = 5, Qual_ConcDBO = 10, Qual_CoefAeracao = 50")
+        Calcular()
+
+        Assert.Equal({"Resumo Resultados"}, Avisos)
+        Dim Sat As Double = Lnk("ConcODOS", 1)
+        Dim D0 As Double = (Sat - 5) / 2
+        Assert.Equal(Sat - D0, Lnk("ConcODIni", 1), 3)
+        Dim D1 As Double = D0 * Math.Exp(-0.5) + 0.49 * 10 / (0.5 - 0.99) * (Math.Exp(-0.99) - Math.Exp(-0.5))
+        Assert.Equal(Sat - D1, Lnk("ConcODFim", 1), 3)
+        Assert.Equal(10 * Math.Exp(-0.99), Lnk("ConcDBOFim", 1), 3)
+    End Sub
 End Class
