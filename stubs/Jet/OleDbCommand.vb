@@ -43,7 +43,12 @@ Namespace Global.System.Data.OleDb
                 End Function)
             Dim Cmd As New SqliteCommand(Sql, Connection.Interna)
             For i As Integer = 0 To Math.Min(Marcas.Count, Parameters.Count) - 1
-                Cmd.Parameters.AddWithValue("@p" & i, Parameters(i).Value)
+                Dim Valor As Object = Parameters(i).Value
+                ' Jet also reads a number passed as text in the user's format (Single.ToString under a
+                ' decimal comma) as that number.
+                Dim Texto As String = TryCast(Valor, String)
+                If Texto IsNot Nothing AndAlso Numero("'" & Texto & "'") <> "'" & Texto & "'" Then Valor = Numero("'" & Texto & "'")
+                Cmd.Parameters.AddWithValue("@p" & i, Valor)
             Next
             Return Cmd
         End Function

@@ -118,7 +118,7 @@ End Class
 ''' background worker), run from the main window's menu on a saved project.
 ''' </summary>
 Public Class CalculaAlocaEvolTests
-    Inherits JanelaPrincipalTeste
+    Inherits CalculoTeste
 
     ''' A column of a results table by its key.
     Private Function Coluna(ByVal Sql As String) As Dictionary(Of Integer, Double)
@@ -136,15 +136,12 @@ Public Class CalculaAlocaEvolTests
             "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1)",
             "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D3', 3, 3, 4, 1), (2, 'D4', 4, 3, 2, 1)",
             "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 3, 0.5), (3, 'L3', 3, 4, 0)")
-        NomeBcoAcqua = Path.Combine(Pasta, "Projeto.OutLSDB")
         Tk_G.FlagUsaOFK = False
         Tk_G.DE_AutoPopSize = False
         Tk_G.DE_PopSize = 40
         Tk_G.DE_MaxGen = 1500
 
-        Dialogos(Sub(D)
-                     Avisos.Add(D.Text) : D.Close()
-                 End Sub, AddressOf F.MenuAcquaCalc.PerformClick)
+        Calcular()
 
         Assert.Equal({"Resumo Resultados"}, Avisos)
         Assert.True(Tk_G.TemResulAloca)

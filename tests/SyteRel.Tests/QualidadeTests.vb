@@ -3,16 +3,19 @@ Imports SyteRel.Comum
 Imports Xunit
 
 ''' <summary>
-''' The main window on a saved project, where "Calcular" runs the allocation with the
-''' Out-of-Kilter engine, whose NetFlowV5.exe runs beside the test host.
+''' The main window on a saved project, in the users' culture, where "Calcular" runs the allocation
+''' (with the Out-of-Kilter engine, its NetFlowV5.exe runs beside the test host).
 ''' </summary>
 Public MustInherit Class CalculoTeste
     Inherits JanelaPrincipalTeste
     Implements IDisposable
 
     Private ReadOnly PastaExe As String = Path.GetDirectoryName(Application.ExecutablePath)
+    Private ReadOnly Cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
+        ' The users' culture, with its decimal comma.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetFlowV5.exe"), Path.Combine(PastaExe, "NetFlowV5.exe"), True)
         NomeBcoAcqua = Path.Combine(Pasta, "Projeto.OutLSDB")
     End Sub
@@ -21,6 +24,7 @@ Public MustInherit Class CalculoTeste
         For Each Arq As String In {"NetFlowV5.exe", "TesteMls.mls", "TesteOut.out", "ExecErro.xxx", "FimCalc.out", "Projeto.mls", "Projeto.out"}
             File.Delete(Path.Combine(PastaExe, Arq))
         Next
+        Threading.Thread.CurrentThread.CurrentCulture = Cultura
         MyBase.Dispose()
     End Sub
 
