@@ -2,7 +2,8 @@
 ' ESRI shapefile through NetTopologySuite.IO.Esri.Shapefile; TGIS_LayerSqlAdo keeps its layer in the
 ' project database (SQLite, through Mono.Data.Sqlite): attributes in <LAYER>_FEA (UID plus one column
 ' per field, a plain table the program also reads and writes by SQL), geometry in <LAYER>_GEO and the
-' layer's row in ttkGISLayerSQL.
+' layer's row in ttkGISLayerSQL. Its fields are the table's columns, UID first, as the program's grids
+' (SELECT * under FieldInfo(i) titles) and attribute lists (field 0 shown as the shape's Uid) read them.
 Imports System.Globalization
 Imports System.Text
 Imports System.Text.RegularExpressions
@@ -157,12 +158,9 @@ Namespace TatukGIS.NDK
                 If mNova Then Exit Sub
                 Using Cmd = Comando(Cnx, "PRAGMA table_info([" & T & "_FEA])"), R = Cmd.ExecuteReader()
                     While R.Read()
-                        Dim Nome = CStr(R("name"))
-                        If Not Nome.Equals("UID", StringComparison.OrdinalIgnoreCase) Then
-                            Dim Decl = Convert.ToString(R("type"))
-                            Dim Larg = Regex.Match(Decl, "\((\d+)")
-                            AddFieldLido(Nome, TipoDoCampo(Decl), If(Larg.Success, CInt(Larg.Groups(1).Value), 0), 0)
-                        End If
+                        Dim Decl = Convert.ToString(R("type"))
+                        Dim Larg = Regex.Match(Decl, "\((\d+)")
+                        AddFieldLido(CStr(R("name")), TipoDoCampo(Decl), If(Larg.Success, CInt(Larg.Groups(1).Value), 0), 0)
                     End While
                 End Using
                 Dim TipoCamada = TGIS_ShapeType.Unknown
@@ -210,6 +208,11 @@ Namespace TatukGIS.NDK
             End Using
         End Sub
 
+        ''' <summary>The UID column is the shape's uid: never written as a field.</summary>
+        Private Shared Function EhUid(nome As String) As Boolean
+            Return nome.Equals("UID", StringComparison.OrdinalIgnoreCase)
+        End Function
+
         Protected Overrides Sub CampoNovo(index As Integer)
             mCamposNovos.Add(FieldInfo(index))
         End Sub
@@ -223,7 +226,7 @@ Namespace TatukGIS.NDK
             Dim T = Table
             Using Cnx = Conecta(), Tr = Cnx.BeginTransaction()
                 If mNova Then
-                    Dim Colunas = String.Concat(Enumerable.Range(0, Fields.Count).Select(Function(i) FieldInfo(i)).Where(Function(f) Not f.Deleted).Select(Function(f) ", [" & f.NewName & "] " & TipoSql(f)))
+                    Dim Colunas = String.Concat(Enumerable.Range(0, Fields.Count).Select(Function(i) FieldInfo(i)).Where(Function(f) Not f.Deleted AndAlso Not EhUid(f.NewName)).Select(Function(f) ", [" & f.NewName & "] " & TipoSql(f)))
                     Executa(Cnx, "CREATE TABLE [" & T & "_FEA] (UID INTEGER NOT NULL PRIMARY KEY" & Colunas & ")")
                     Executa(Cnx, "CREATE TABLE IF NOT EXISTS [" & T & "_GEO] (UID INTEGER NOT NULL PRIMARY KEY, XMIN DOUBLE NOT NULL, XMAX DOUBLE NOT NULL, YMIN DOUBLE NOT NULL, YMAX DOUBLE NOT NULL, SHAPETYPE SMALLINT, GEOMETRY BLOB)")
                     Executa(Cnx, "CREATE TABLE IF NOT EXISTS ttkGISLayerSQL (NAME VARCHAR(64) COLLATE NOCASE NOT NULL, XMIN DOUBLE, XMAX DOUBLE, YMIN DOUBLE, YMAX DOUBLE, SHAPETYPE SMALLINT)")
@@ -243,11 +246,11 @@ Namespace TatukGIS.NDK
                 Next
                 For Each S In Mudados
                     If Novos.Contains(S.Uid) Then
-                        Dim Nomes = S.Valores.Where(Function(v) v.Value IsNot Nothing AndAlso Campo(v.Key) IsNot Nothing).Select(Function(v) v.Key).ToList()
+                        Dim Nomes = S.Valores.Where(Function(v) v.Value IsNot Nothing AndAlso Campo(v.Key) IsNot Nothing AndAlso Not EhUid(v.Key)).Select(Function(v) v.Key).ToList()
                         Dim Sql = "INSERT INTO [" & T & "_FEA] (UID" & String.Concat(Nomes.Select(Function(n) ", [" & n & "]")) & ") VALUES (@p0" & String.Concat(Nomes.Select(Function(n, i) ", @p" & (i + 1))) & ")"
                         Executa(Cnx, Sql, {CObj(S.Uid)}.Concat(Nomes.Select(Function(n) S.Valores(n))).ToArray())
-                    ElseIf S.CamposMudados.Count > 0 Then
-                        Dim Nomes = S.CamposMudados.Select(Function(n) Campo(n).NewName).ToList()
+                    ElseIf S.CamposMudados.Any(Function(n) Not EhUid(n)) Then
+                        Dim Nomes = S.CamposMudados.Where(Function(n) Not EhUid(n)).Select(Function(n) Campo(n).NewName).ToList()
                         Dim Sql = "UPDATE [" & T & "_FEA] SET " & String.Join(", ", Nomes.Select(Function(n, i) "[" & n & "] = @p" & (i + 1))) & " WHERE UID = @p0"
                         Executa(Cnx, Sql, {CObj(S.Uid)}.Concat(Nomes.Select(Function(n) S.GetField(n))).ToArray())
                     End If
@@ -260,6 +263,11 @@ Namespace TatukGIS.NDK
                 Next
                 Tr.Commit()
             End Using
+            ' A new table's UID column becomes the first field, as when the layer is read.
+            If mNova AndAlso Campo("UID") Is Nothing Then Fields.Lista.Insert(0, New TGIS_FieldInfo With {.NewName = "UID", .FieldType = TGIS_FieldType.Number})
+            For Each S In Formas
+                S.Valores("UID") = CLng(S.Uid)
+            Next
             mNova = False
             mCamposNovos.Clear()
             LimpaMudancas()

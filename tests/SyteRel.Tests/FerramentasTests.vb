@@ -9,6 +9,15 @@ Imports Xunit
 ''' </summary>
 Public Class FerramentasTests
     Inherits JanelaPrincipalTeste
+    Implements IDisposable
+
+    ''' Closes the windows the test left open.
+    Public Shadows Sub Dispose() Implements IDisposable.Dispose
+        For Each Janela As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X IsNot F).ToList()
+            Janela.Close()
+        Next
+        MyBase.Dispose()
+    End Sub
 
     ''' Notes each message box as "title: text" and presses its button; other windows are noted by title and closed.
     Private Sub Anota(ByVal D As Form)
@@ -136,7 +145,6 @@ Public Class FerramentasTests
         Dim V As TGIS_Extent = F.GIS.VisibleExtent
         Assert.Equal(60, (V.XMin + V.XMax) / 2, 6)
         Assert.Empty(Avisos)
-        C.Close()
     End Sub
 
     ''' Ajuda ▸ Sobre o Modelo shows the program's name and version until Ok.

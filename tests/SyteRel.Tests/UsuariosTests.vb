@@ -28,7 +28,11 @@ Public Class UsuariosTests
         Pocos = CType(F.GIS.Get("Poços"), TGIS_LayerVector)
     End Sub
 
+    ''' Closes the windows the test left open, and puts back the users' definition.
     Public Shadows Sub Dispose() Implements IDisposable.Dispose
+        For Each Janela As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X IsNot F).ToList()
+            Janela.Close()
+        Next
         DefUsu = New DefUsuarios : FatorConvDemGrupos = 0 : NomeGrpUsu = Nothing : NomeArea = ""
         MyBase.Dispose()
     End Sub
@@ -58,6 +62,14 @@ Public Class UsuariosTests
 
     Private Function Grupos() As frmGrupos
         Return Application.OpenForms.OfType(Of frmGrupos)().Single()
+    End Function
+
+    ''' The grid's column titles, then its rows as "value|value|...".
+    Private Function Grade(ByVal G As frmGrupos) As String()
+        Dim P As FarPoint.Win.Spread.SheetView = G.FpSpreadGrupos.Sheets(0)
+        Dim Colunas As IEnumerable(Of Integer) = Enumerable.Range(0, P.ColumnCount)
+        Return {String.Join("|", Colunas.Select(Function(C) P.ColumnHeader.Cells(0, C).Text))}.Concat(
+            Enumerable.Range(0, P.RowCount).Select(Function(R) String.Join("|", Colunas.Select(Function(C) P.Cells(R, C).Text)))).ToArray()
     End Function
 
     Private Function Selecionados() As IEnumerable(Of Integer)
@@ -98,7 +110,6 @@ Public Class UsuariosTests
         U = Application.OpenForms.OfType(Of frmUsuLayAtrib)().Single()
         Assert.Equal({"Poços", "Vazao", "l/s"}, {U.CmbLay.Text, U.CmbAtrib.Text, U.CmbUnid.Text})
         Assert.DoesNotContain(NomeLayer(3), U.CmbLay.Items.Cast(Of String)())
-        U.Close()
     End Sub
 
     <Fact>
@@ -113,13 +124,13 @@ Public Class UsuariosTests
         Dialogos(AddressOf Responde, AddressOf F.MenuUsuGrpArea.PerformClick)
         Dim G As frmGrupos = Grupos()
         Assert.Equal("Elementos: 2, Demanda total (m³/s): 0.0035", G.LblAguarde.Text)
+        Assert.Equal({"UID|Nome|Vazao", "1|P1|1.5", "2|P2|2"}, Grade(G))
         Assert.Equal({1, 2}, Selecionados())
 
         Dialogos(AddressOf Responde, AddressOf G.BtnGrava.PerformClick)
         Assert.Equal({"OK: Grupo de usuários 'Grupo Sul' gravado com sucesso no Banco"}, Avisos)
         Assert.Equal(2L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Grp_Usugrupo_sul_FEA"))
         Assert.Equal("Grupo Sul", BancoDeTeste.Valor(WorkBco, "SELECT Nome_Feicao FROM Nome_Layer WHERE Nome_Table = 'Grp_Usugrupo_sul'"))
-        G.Close()
     End Sub
 
     <Fact>
@@ -127,6 +138,7 @@ Public Class UsuariosTests
         DefineUsuarios()
         Dim G As frmGrupos = GrupoPorAtributos()
         Assert.Empty(Avisos)
+        Assert.Equal({"Nome", "Vazao"}, G.CmbAtrib1.Items.Cast(Of String)())
         Assert.Equal("Elementos: 2, Demanda total (m³/s): 0.0035", G.LblAguarde.Text)
         Assert.Equal({1, 2}, Selecionados())
 
@@ -138,7 +150,6 @@ Public Class UsuariosTests
         G.BtnLoca.PerformClick()
         Dim V As TGIS_Extent = F.GIS.VisibleExtent
         Assert.Equal({30.0, -20.0}, {(V.XMin + V.XMax) / 2, (V.YMin + V.YMax) / 2})
-        G.Close()
     End Sub
 
     <Fact>
@@ -165,7 +176,6 @@ Public Class UsuariosTests
         Assert.NotNull(F.GIS.Get("Grupo Sul"))
         G = Grupos()
         Assert.Equal("Elementos: 2, Demanda total (m³/s): 0.0035", G.LblAguarde.Text)
-        Assert.Equal({"P1", "P2"}, {G.FpSpreadGrupos.Sheets(0).Cells(0, 1).Text, G.FpSpreadGrupos.Sheets(0).Cells(1, 1).Text})
-        G.Close()
+        Assert.Equal({"UID|Nome|Vazao", "1|P1|1.5", "2|P2|2"}, Grade(G))
     End Sub
 End Class
