@@ -103,6 +103,8 @@ Public Class FerramentasTests
                                       ' Blank values and repeated ones each get their own entry.
                                       Assert.Equal({"Campo_Vazio_1", "Rio", "Rio_3"}, L.CmbElem.Items.Cast(Of String)())
                                       L.CmbElem.SelectedItem = "Rio_3"
+                                      Dim Info As ListViewItem = L.LstInfo.Items(1)
+                                      Assert.Equal("UID 3, Nome Rio", L.LstInfo.Items(0).Text & " " & L.LstInfo.Items(0).SubItems(1).Text & ", " & Info.Text & " " & Info.SubItems(1).Text)
                                       L.BtnLoca.PerformClick()
                                   End Sub)
         Assert.Empty(Avisos)
@@ -130,7 +132,8 @@ Public Class FerramentasTests
         Application.DoEvents()
         Assert.Empty(Avisos)
         Assert.Equal("Elementos: 2", C.LblAguarde.Text)
-        Assert.Equal({"2", "3"}, {C.Planilha.Sheets(0).Cells(0, 0).Text, C.Planilha.Sheets(0).Cells(1, 0).Text})
+        Dim P As FarPoint.Win.Spread.SheetView = C.Planilha.Sheets(0)
+        Assert.Equal({"UID", "Nome", "2", "B", "3", "C"}, {P.ColumnHeader.Cells(0, 0).Text, P.ColumnHeader.Cells(0, 1).Text, P.Cells(0, 0).Text, P.Cells(0, 1).Text, P.Cells(1, 0).Text, P.Cells(1, 1).Text})
 
         Dim Grade As DataGridView = C.Planilha.Controls.OfType(Of DataGridView)().Single()
         Dim R As Rectangle = Grade.GetCellDisplayRectangle(1, 1, False)
