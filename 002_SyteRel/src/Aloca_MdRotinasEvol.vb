@@ -271,7 +271,11 @@ Public Class Aloca_MdRotinasEvol
         Fr.LblCalc.Text = "Montando variáveis..."
         Fr.Refresh()
 
-        MontaVarEvol(NumMaxPto, NumMaxLnk)
+        ' A network it refuses (it has said why) is not calculated, as in the OFK engine.
+        If Not MontaVarEvol(NumMaxPto, NumMaxLnk) Then
+            Fr.Close()
+            Return False
+        End If
 
         Fr.LblCalc.Text = "Iniciando o cálculo ..."
         Fr.Refresh()

@@ -157,4 +157,21 @@ Public Class CalculaAlocaEvolTests
         ' The project was saved with its results.
         Assert.Equal(2L, BancoDeTeste.Valor(NomeBcoAcqua, "SELECT COUNT(*) FROM Aloca_ResulDem"))
     End Sub
+
+    <Fact>
+    Public Sub Calcular_ReservatorioComDoisLinksDeSaidaAvisaENaoCalcula()
+        BancoDeTeste.Executa(WorkBco,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 5)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D2', 2, 3, 1, 1), (2, 'D3', 3, 3, 1, 1)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 1, 3, 0)")
+        Tk_G.FlagUsaOFK = False
+        Tk_G.DE_MaxGen = 10
+
+        Calcular()
+
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.False(Tk_G.TemResulAloca)
+        Assert.Empty(Application.OpenForms.OfType(Of frmCalculoEvol)())
+        Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
 End Class
