@@ -60,6 +60,13 @@ Public Class UsuariosTests
         Return U
     End Function
 
+    ''' Ferramentas ▸ Área Limite ▸ Desenha: the square of half side L around the origin, closed by the right button.
+    Private Sub DesenhaArea(ByVal L As Integer)
+        F.MenuAreaLimDesenha.PerformClick()
+        Clique(-L, -L) : Clique(L, -L) : Clique(L, L) : Clique(-L, L)
+        Clique(0, 0, MouseButtons.Right)
+    End Sub
+
     Private Function Grupos() As frmGrupos
         Return Application.OpenForms.OfType(Of frmGrupos)().Single()
     End Function
@@ -93,7 +100,17 @@ Public Class UsuariosTests
 
     <Fact>
     Public Sub LayerEAtributo_DefineOsUsuariosEHabilitaOsGrupos()
-        Dim U As frmUsuLayAtrib = DefineUsuarios()
+        ' With no unit chosen, Ok only asks for it.
+        F.MenuUsuLayAtrib.PerformClick()
+        Dim U As frmUsuLayAtrib = Application.OpenForms.OfType(Of frmUsuLayAtrib)().Single()
+        U.CmbLay.SelectedItem = "Poços"
+        U.CmbAtrib.SelectedItem = "Vazao"
+        Dialogos(AddressOf Responde, AddressOf U.BtnOk.PerformClick)
+        Assert.Equal({"Aviso: É necessário definir o layer, o atributo e a unidade das vazões."}, Avisos)
+        Assert.Null(DefUsu.NomeLay)
+        U.Close()
+
+        U = DefineUsuarios()
         Assert.True(U.IsDisposed)
         Assert.Equal("Poços", DefUsu.NomeLay)
         Assert.Equal("pocos", DefUsu.NomeTab)
@@ -115,9 +132,7 @@ Public Class UsuariosTests
     <Fact>
     Public Sub GrupoDaAreaLimite_ListaSomaEGrava()
         DefineUsuarios()
-        F.MenuAreaLimDesenha.PerformClick()
-        Clique(-50, -50) : Clique(50, -50) : Clique(50, 50) : Clique(-50, 50)
-        Clique(0, 0, MouseButtons.Right)
+        DesenhaArea(50)
         F.MenuUsuarios.PerformSelect()
         Assert.True(F.MenuUsuGrpArea.Enabled)
 
@@ -131,6 +146,16 @@ Public Class UsuariosTests
         Assert.Equal({"OK: Grupo de usuários 'Grupo Sul' gravado com sucesso no Banco"}, Avisos)
         Assert.Equal(2L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Grp_Usugrupo_sul_FEA"))
         Assert.Equal("Grupo Sul", BancoDeTeste.Valor(WorkBco, "SELECT Nome_Feicao FROM Nome_Layer WHERE Nome_Table = 'Grp_Usugrupo_sul'"))
+    End Sub
+
+    <Fact>
+    Public Sub GrupoDaAreaLimite_SemUsuariosNaAreaSoAvisa()
+        DefineUsuarios()
+        DesenhaArea(5)
+        F.MenuUsuarios.PerformSelect()
+        Dialogos(AddressOf Responde, AddressOf F.MenuUsuGrpArea.PerformClick)
+        Assert.Equal({"Aviso: Não existe nenhum usuário na área limite."}, Avisos)
+        Assert.Empty(Application.OpenForms.OfType(Of frmGrupos)())
     End Sub
 
     <Fact>
