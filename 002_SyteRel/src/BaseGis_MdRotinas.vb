@@ -791,7 +791,8 @@ Public Module BaseGis_MdRotinas
                         Grv = True
                     Else
                         UmLayer = Nothing
-                        ObsRep = True
+                        ' Only QuemCria 1 asks again; the name of Lay would fail the same way forever.
+                        ObsRep = (QuemCria = 1)
                     End If
                 Else
                     ObsRep = False

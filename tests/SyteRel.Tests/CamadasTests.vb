@@ -77,6 +77,17 @@ Public Class CamadasTests
     End Sub
 
     <Fact>
+    Public Sub CriaLayer_ComNomeJaGravadoAvisaENaoGrava()
+        CriaLayer("Lotes")
+        Dialogos(Sub(D) Responde("Lotes", D), AddressOf F.MenuLayRetLeg.PerformClick)
+        Clique(-40, 0)
+        Dialogos(Sub(D) Responde("Lotes", D), AddressOf F.MenuCriaLayer.PerformClick)
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.Null(F.GIS.Get("Lotes"))
+        Assert.Equal(2L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM lotes_FEA"))
+    End Sub
+
+    <Fact>
     Public Sub AbreProjeto_PeloMenuTrazOLayerDoUsuario()
         CriaLayer("Área Norte")
         Dim Projeto As String = Path.Combine(Pasta, "Projeto.OutLSDB")
