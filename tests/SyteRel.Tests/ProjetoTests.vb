@@ -24,6 +24,9 @@ Public Class ProjetoTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' Later tests start from no project and nothing to save.
+        flagPrecisaSalvar = False
+        NomeBcoAcqua = ""
         Directory.Delete(Pasta, True)
     End Sub
 
