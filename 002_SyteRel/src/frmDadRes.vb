@@ -379,7 +379,7 @@ Public Class frmDadRes
         End Select
     End Sub
 
-    Private Sub Txt_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtQreg.TextChanged, TxtNome.TextChanged
+    Private Sub Txt_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtQreg.TextChanged, TxtNome.TextChanged, txtCoefAerDiss.TextChanged, txtVolRes.TextChanged
         If Not flagEstaCarregando Then
             flagMudouValor = True
         End If

@@ -1,0 +1,99 @@
+Imports System.Reflection
+Imports SyteRel.Comum
+Imports TatukGIS.NDK
+Imports Xunit
+
+''' <summary>
+''' Entering data: one element's data by a right click on it, the global data tables (Dados Globais)
+''' and the general settings (Definições Gerais), with the dialogs filled in as a user would.
+''' </summary>
+Public Class DadosTests
+    Inherits JanelaPrincipalTeste
+
+    ''' A reservoir at (-50,0), a passage node at (0,0) and a demand at (50,0), drawn with the
+    ''' toolbar (NumPonto 1, 2, 3), and a result of an earlier calculation.
+    Public Sub New()
+        FlagDesenha = Flag.NaoDesenha
+        Botao(F.botRes) : Clique(-50, 0)
+        Botao(F.botNode) : Clique(0, 0)
+        Botao(F.botDem) : Clique(50, 0)
+        Botao(F.BtnPointer)
+        F.GIS.SaveAll()
+        BancoDeTeste.Executa(WorkBco, "INSERT INTO Aloca_ResulDem (Dem) VALUES (3)", "INSERT INTO Qual_ResulPto (NumPto) VALUES (3)")
+    End Sub
+
+    Private Sub Botao(ByVal B As ToolBarButton)
+        F.TBar.GetType().GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TBar, {New ToolBarButtonClickEventArgs(B)})
+    End Sub
+
+    Private Function Sql(ByVal Texto As String) As Object
+        Return BancoDeTeste.Valor(WorkBco, Texto)
+    End Function
+
+    ''' A right click at (X,0) whose dialog, of type T, gets Preenche then its Ok; any other window
+    ''' is noted and closed.
+    Private Sub Dados(Of T As Form)(ByVal X As Integer, ByVal Preenche As Action(Of T))
+        Dim Feito As Boolean = False
+        Dialogos(Sub(D)
+                     If TypeOf D Is T AndAlso Not Feito Then
+                         Feito = True
+                         Preenche(CType(D, T))
+                         D.Controls.Find("botOk", True).OfType(Of Button)().First().PerformClick()
+                     Else
+                         Avisos.Add(D.Text) : D.Close()
+                     End If
+                 End Sub, Sub() Clique(X, 0, MouseButtons.Right))
+        Assert.True(Feito)
+    End Sub
+
+    <Fact>
+    Public Sub DadosDoNo_OkGravaEApagaResultados()
+        Dados(Of frmDadDem)(0, Sub(D)
+                                   D.txtNomeNo.Text = "Ponte"
+                                   D.txtLancNo.Text = "1.5"
+                                   D.txtCoefDiss.Text = "20"
+                                   D.sprLanc.Sheets(0).Cells(2, 0).Value = 7.5
+                               End Sub)
+        Assert.Empty(Avisos)
+        Assert.Equal("Ponte|1.5|20.0|7.5", Sql("SELECT Nome||'|'||Lanc||'|'||Qual_CoefAeracao||'|'||Qual_ConcDBO FROM Tk_No_FEA"))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Qual_ResulPto"))
+    End Sub
+
+    <Fact>
+    Public Sub DadosDoReservatorio_OkGravaEApagaResultados()
+        Dados(Of frmDadRes)(-50, Sub(D)
+                                     D.TxtNome.Text = "Oros"
+                                     D.TxtQreg.Text = "2.5"
+                                     D.sprCond.Sheets(0).Cells(10, 0).Value = 25
+                                 End Sub)
+        Assert.Empty(Avisos)
+        Assert.Equal("Oros|2.5|25.0", Sql("SELECT Nome||'|'||Qreg||'|'||Qual_ConcTemp FROM Tk_Res_FEA"))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
+
+    ''' The volume and the aeration are saved even when they are the only values changed.
+    <Fact>
+    Public Sub DadosDoReservatorio_SoVolumeEAeracaoTambemSaoGravados()
+        Dados(Of frmDadRes)(-50, Sub(D)
+                                     D.txtVolRes.Text = "1900"
+                                     D.txtCoefAerDiss.Text = "30"
+                                 End Sub)
+        Assert.Empty(Avisos)
+        Assert.Equal("1900.0|30.0", Sql("SELECT Volume||'|'||Qual_CoefAeracao FROM Tk_Res_FEA"))
+    End Sub
+
+    <Fact>
+    Public Sub DadosDaDemanda_RetornoEmPorcentoGravaVazaoEPonto()
+        Dados(Of frmDadDem)(50, Sub(D)
+                                    D.TxtNome.Text = "Irrigacao"
+                                    D.TxtDem.Text = "2"
+                                    D.TxtDemPrior.Text = "3"
+                                    D.txtLanc.Text = "25"
+                                    D.cboPtoLanc.SelectedItem = "No_1"
+                                End Sub)
+        Assert.Empty(Avisos)
+        Assert.Equal("Irrigacao|2.0|3|0.5|2", Sql("SELECT Nome||'|'||Dem||'|'||DemPrior||'|'||Lanc||'|'||PtoLanc FROM Tk_Dem_FEA"))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
+End Class
