@@ -44,12 +44,12 @@ Public Class InputBox
     ''' <param name="Prompt">Mensagem mostrada acima da caixa de texto</param>
     ''' <param name="Titulo">Titulo da janela</param>
     ''' <param name="Padrao">Texto inicial da caixa de texto</param>
-    ''' <returns>O botao pressionado (OK ou Cancel) e o texto digitado</returns>
+    ''' <returns>O botao pressionado (OK ou Cancel) e o texto digitado; com Cancel, texto vazio (os chamadores so leem o texto)</returns>
     Public Overloads Shared Function Show(ByVal Prompt As String, ByVal Titulo As String, ByVal Padrao As String) As InputBoxResult
         Using F As New InputBox(Prompt, Titulo, Padrao)
             Dim Res As New InputBoxResult
             Res.ReturnCode = F.ShowDialog()
-            Res.Text = F.TxtResposta.Text
+            Res.Text = If(Res.ReturnCode = DialogResult.OK, F.TxtResposta.Text, "")
             Return Res
         End Using
     End Function

@@ -41,12 +41,20 @@ Public Class CamadasTests
     End Sub
 
     ''' Three squares on the layer "Quadras"; the first two are selected with the pointer and become
-    ''' the layer Nome through Ferramentas ▸ Cria Layer com Selecionados.
-    Private Sub CriaLayer(ByVal Nome As String)
+    ''' the layer Nome through Ferramentas ▸ Cria Layer com Selecionados (the name prompt closed
+    ''' with Botao).
+    Private Sub CriaLayer(ByVal Nome As String, Optional ByVal Botao As String = "OK")
         Camada("Quadras", TGIS_ShapeType.Polygon, {-60, -20, -20, -20, -20, 20, -60, 20}, {0, -20, 40, -20, 40, 20, 0, 20}, {50, 50, 60, 50, 60, 60})
         F.CtxMenuPointerSelecao.PerformClick()
         Clique(-40, 0) : Clique(20, 0)
-        Dialogos(Sub(D) Responde(Nome, D), AddressOf F.MenuCriaLayer.PerformClick)
+        Dialogos(Sub(D)
+                     If TypeOf D Is PelsaVex.Uteis.InputBox Then
+                         D.Controls.OfType(Of TextBox)().First().Text = Nome
+                         D.Controls.OfType(Of Button)().First(Function(B) B.Text = Botao).PerformClick()
+                     Else
+                         Responde(Nome, D)
+                     End If
+                 End Sub, AddressOf F.MenuCriaLayer.PerformClick)
     End Sub
 
     Private Function Formas(ByVal Nome As String) As Integer
@@ -74,6 +82,14 @@ Public Class CamadasTests
         Dialogos(Sub(D) Responde("Vazio", D), AddressOf F.MenuCriaLayer.PerformClick)
         Assert.Equal({"Aviso"}, Avisos)
         Assert.Null(F.GIS.Get("Vazio"))
+    End Sub
+
+    <Fact>
+    Public Sub CriaLayer_CanceladoNaoGrava()
+        CriaLayer("Lotes", "Cancelar")
+        Assert.Empty(Avisos)
+        Assert.Null(F.GIS.Get("Lotes"))
+        Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Nome_Layer"))
     End Sub
 
     <Fact>
