@@ -93,6 +93,18 @@ Public Class CamadasTests
     End Sub
 
     <Fact>
+    Public Sub CriaLayer_RecusaPontosEPoligonosJuntos()
+        Camada("Poços", TGIS_ShapeType.Point, {80, 80})
+        Camada("Quadras", TGIS_ShapeType.Polygon, {-60, -20, -20, -20, -20, 20, -60, 20})
+        F.CtxMenuPointerSelecao.PerformClick()
+        Clique(80, 80) : Clique(-40, 0)
+        Dialogos(Sub(D) Responde("Mistura", D), AddressOf F.MenuCriaLayer.PerformClick)
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.Null(F.GIS.Get("Mistura"))
+        Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Nome_Layer"))
+    End Sub
+
+    <Fact>
     Public Sub CriaLayer_ComNomeJaGravadoAvisaENaoGrava()
         CriaLayer("Lotes")
         Dialogos(Sub(D) Responde("Lotes", D), AddressOf F.MenuLayRetLeg.PerformClick)
