@@ -53,8 +53,8 @@ Public Class frmDadRes
         Dim _CoefAeracaoDiss As Double
         Dim _volResh As Double
 
-        ' Mono raises FormClosing before the Ok button's Click, so its DialogResult counts as the click.
-        If DialogResult = DialogResult.OK Then flagClicouBtnOk = True
+        ' Mono raises FormClosing before the Ok button's Click, whose flag would outlast a refused Ok, so the DialogResult alone marks an Ok close.
+        flagClicouBtnOk = (DialogResult = DialogResult.OK)
         If flagClicouBtnOk Then
 
             Try

@@ -31,8 +31,8 @@ Public Class frmDefGerais
 
             ' Settings are written only when OK was pressed and a handler flagged a change.
             ' Cancel, or OK with nothing flagged, closes without touching Tk_G.
-            ' Mono raises FormClosing before the Ok button's Click, so its DialogResult counts as the click.
-            If DialogResult = DialogResult.OK Then ClicouBtnOk = True
+            ' Mono raises FormClosing before the Ok button's Click, whose flag would outlast a refused Ok, so the DialogResult alone marks an Ok close.
+            ClicouBtnOk = (DialogResult = DialogResult.OK)
             If ClicouBtnOk = True And MudouValor = True Then
                 ' Reset before validating, so if the close is cancelled below, a later close by
                 ' any other means writes nothing unless OK is pressed again.

@@ -96,4 +96,77 @@ Public Class DadosTests
         Assert.Equal("Irrigacao|2.0|3|0.5|2", Sql("SELECT Nome||'|'||Dem||'|'||DemPrior||'|'||Lanc||'|'||PtoLanc FROM Tk_Dem_FEA"))
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
     End Sub
+
+    ''' Dados Globais (BtnDadGlob): the elements Nomes chosen in the list Lista, then BotDados, whose
+    ''' grid (Comum_FrDados) gets Edita (a user's typing) and Ok; a grid that stays open (a value
+    ''' refused) is left by Cancel and gives False. The top window is answered first.
+    Private Function DadosGlobais(ByVal Lista As Func(Of frmDefDados, ListBox), ByVal BotDados As Func(Of frmDefDados, Button),
+                                  ByVal Nomes As String(), ByVal Edita As Action(Of DataGridView)) As Boolean
+        Dim Etapa As Integer = 0, Recusado As Boolean = False
+        Dialogos(Sub(D)
+                     If D IsNot Application.OpenForms.Cast(Of Form)().Last(Function(X) X.Modal AndAlso X.Visible) Then Return
+                     Dim Grade = TryCast(D, Comum.Comum_FrDados)
+                     Dim Def = TryCast(D, frmDefDados)
+                     If Def IsNot Nothing AndAlso Etapa = 0 Then
+                         For Each N As String In Nomes
+                             Lista(Def).SetSelected(Lista(Def).Items.IndexOf(N), True)
+                         Next
+                         ' The pages that hold the button, opened as the user would.
+                         Dim C As Control = BotDados(Def)
+                         Do Until C Is Def
+                             If TypeOf C Is TabPage Then CType(C.Parent, TabControl).SelectedTab = CType(C, TabPage)
+                             C = C.Parent
+                         Loop
+                         Etapa = 1
+                         Def.BeginInvoke(New Action(AddressOf BotDados(Def).PerformClick))
+                     ElseIf Def IsNot Nothing AndAlso Etapa = 2 Then
+                         Etapa = 3
+                         Def.botSair.PerformClick()
+                     ElseIf Grade IsNot Nothing AndAlso Etapa = 1 Then
+                         Edita(Grade.sprDados.Controls.OfType(Of DataGridView)().First())
+                         Etapa = 2
+                         Grade.BeginInvoke(New Action(AddressOf Grade.botOk.PerformClick))
+                     ElseIf Grade IsNot Nothing Then
+                         Recusado = True
+                         Grade.botCanc.PerformClick()
+                     ElseIf Def Is Nothing Then
+                         Avisos.Add(D.Text) : D.Close()
+                     End If
+                 End Sub, Sub() Botao(F.BtnDadGlob))
+        Assert.Equal(3, Etapa)
+        Return Not Recusado
+    End Function
+
+    <Fact>
+    Public Sub DadosGlobais_DemandasEditadasNaGradeSaoGravadas()
+        Botao(F.botDem) : Clique(80, 0)
+        Botao(F.BtnPointer)
+        F.GIS.SaveAll()
+
+        Assert.True(DadosGlobais(Function(D) D.lstDefDem, Function(D) D.botDadosDem, {"Dem_1", "Dem_2"},
+                                 Sub(G)
+                                     G(0, 1).Value = "3"
+                                     G(1, 1).Value = "2"
+                                 End Sub))
+
+        Assert.Empty(Avisos)
+        Assert.Equal("3.0|2", Sql("SELECT Dem||'|'||DemPrior FROM Tk_Dem_FEA WHERE Nome = 'Dem_2'"))
+        Assert.Equal("0.0|1", Sql("SELECT Dem||'|'||DemPrior FROM Tk_Dem_FEA WHERE Nome = 'Dem_1'"))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
+
+    <Fact>
+    Public Sub DadosGlobais_LancamentoMaiorQueADemandaERecusado()
+        Dim Ok As Boolean = DadosGlobais(Function(D) D.lstDefDem, Function(D) D.botDadosDem, {"Dem_1"},
+                                         Sub(G)
+                                             G(0, 0).Value = "2"
+                                             G(2, 0).Value = "3"
+                                             G(3, 0).Value = "No_1"
+                                         End Sub)
+
+        Assert.False(Ok)
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.Equal("0.0|0.0", Sql("SELECT Dem||'|'||Lanc FROM Tk_Dem_FEA"))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
 End Class

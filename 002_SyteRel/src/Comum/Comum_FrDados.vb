@@ -53,8 +53,8 @@ Public Class Comum_FrDados
             ' Closing with Cancel, with the window button, or with no edits writes nothing. The
             ' flag is cleared before validation, so after a rejected value the user must press Ok
             ' again to retry the save.
-            ' Mono raises FormClosing before the Ok button's Click, so its DialogResult counts as the click.
-            If DialogResult = DialogResult.OK Then ClicouBotOk = True
+            ' Mono raises FormClosing before the Ok button's Click, whose flag would outlast a refused Ok, so the DialogResult alone marks an Ok close.
+            ClicouBotOk = (DialogResult = DialogResult.OK)
             If ClicouBotOk And Mudou Then
                 ClicouBotOk = False
                 ' The cell type used as validator depends on the table being edited. The treatment
