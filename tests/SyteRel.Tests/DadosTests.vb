@@ -169,4 +169,67 @@ Public Class DadosTests
         Assert.Equal("0.0|0.0", Sql("SELECT Dem||'|'||Lanc FROM Tk_Dem_FEA"))
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
     End Sub
+
+    ''' Definições Gerais (BtnDG): Preenche fills frmDefGerais, which then gets Ok.
+    Private Sub DefinicoesGerais(ByVal Preenche As Action(Of frmDefGerais))
+        Dim Feito As Boolean = False
+        Dialogos(Sub(D)
+                     If TypeOf D Is frmDefGerais AndAlso Not Feito Then
+                         Feito = True
+                         Preenche(CType(D, frmDefGerais))
+                         D.BeginInvoke(New Action(AddressOf CType(D, frmDefGerais).botOk.PerformClick))
+                     ElseIf Not TypeOf D Is frmDefGerais Then
+                         Avisos.Add(D.Text) : D.Close()
+                     End If
+                 End Sub, Sub() Botao(F.BtnDG))
+        Assert.True(Feito)
+    End Sub
+
+    <Fact>
+    Public Sub DefinicoesGerais_MotorEvolutivoEParametrosVaoParaTkG()
+        BancoDeTeste.Executa(WorkBco, "INSERT INTO Qual_ResulLnk (NumLnk) VALUES (1)")
+        DefinicoesGerais(Sub(D)
+                             D.rdNaoLinear.Checked = True
+                             D.txtF.Text = (0.8).ToString()
+                             D.txtCR.Text = (0.3).ToString()
+                             D.txtMaxGen.Text = "300"
+                             D.cboEstrategia.SelectedIndex = 5
+                             D.chkAutoPopSize.Checked = False
+                             D.txtPopSize.Text = "40"
+                             D.chkConsiderarRestricoesLInks.Checked = False
+                             D.chkColi.Checked = True
+                         End Sub)
+        Assert.Empty(Avisos)
+        Assert.False(Tk_G.FlagUsaOFK)
+        Assert.Equal(0.8F, Tk_G.DE_F)
+        Assert.Equal(0.3F, Tk_G.DE_CR)
+        Assert.Equal({300, 6, 40}, {Tk_G.DE_MaxGen, Tk_G.DE_Strategy, Tk_G.DE_PopSize})
+        Assert.False(Tk_G.DE_AutoPopSize)
+        Assert.False(Tk_G.DE_RestricoesLinks)
+        Assert.True(Tk_G.Qual_CalcColi)
+        Assert.True(flagPrecisaSalvar)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Qual_ResulLnk"))
+    End Sub
+
+    <Fact>
+    Public Sub Classes_MostraOsLimitesDeQualClasses()
+        Dim Valor As Object = Nothing, Vazia As String = Nothing
+        Dialogos(Sub(D)
+                     If TypeOf D Is frmDefGerais Then
+                         If Valor Is Nothing Then D.BeginInvoke(New Action(AddressOf CType(D, frmDefGerais).botClasses.PerformClick)) Else CType(D, frmDefGerais).botCancelar.PerformClick()
+                     ElseIf TypeOf D Is frmClasses Then
+                         With CType(D, frmClasses).sprClasses.Sheets(0)
+                             Valor = .Cells(2, 1).Value
+                             Vazia = .Cells(0, 4).Text
+                         End With
+                         CType(D, frmClasses).botSair.PerformClick()
+                     Else
+                         Avisos.Add(D.Text) : D.Close()
+                     End If
+                 End Sub, Sub() Botao(F.BtnDG))
+        Assert.Empty(Avisos)
+        ' Row 2 is DBO and column 1 class 1; a zero limit shows blank.
+        Assert.Equal(CDbl(Sql("SELECT ConcDBO FROM Qual_Classes WHERE Classe = 1")), CDbl(Valor), 6)
+        Assert.Equal("", Vazia)
+    End Sub
 End Class
