@@ -111,8 +111,8 @@ Public Class frmDadLnk
     ''' rejected value keeps the form open on it.
     ''' </summary>
     Private Sub frmDadLnk_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Mono raises FormClosing before the Ok button's Click, so its DialogResult counts as the click.
-        If DialogResult = DialogResult.OK Then flagClicouBtnOk = True
+        ' Mono raises FormClosing before the Ok button's Click, whose flag would outlast a refused Ok, so the DialogResult alone marks an Ok close.
+        flagClicouBtnOk = (DialogResult = DialogResult.OK)
         If Not (flagClicouBtnOk And flagMudouValor) Then Exit Sub
         flagClicouBtnOk = False
         Try
