@@ -81,6 +81,20 @@ Public Class RedeTests
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Tk_Link_FEA"))
     End Sub
 
+    ''' "Encerra traçado" (right-click menu) drops the link being traced; the next one starts anew.
+    <Fact>
+    Public Sub Link_EncerraTracadoAbandonaOLinkIniciado()
+        Botao(F.botRes) : Clique(-50, 0)
+        Botao(F.botDem) : Clique(50, 0)
+        Botao(F.botLink) : Clique(-50, 0) : Clique(0, 30)
+
+        F.CtxMenuCancela.PerformClick()
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Tk_Link_FEA"))
+
+        Botao(F.botLink) : Clique(50, 0) : Clique(-50, 0)
+        Assert.Equal("2|1|1", Sql("SELECT NoIni||'|'||NoFim||'|'||COUNT(*) FROM Tk_Link_FEA"))
+    End Sub
+
     <Fact>
     Public Sub Apaga_NoLevaSeusLinksELancamentos_LinkSozinho()
         Rede()
