@@ -147,6 +147,8 @@ Namespace TatukGIS.NDK
 
         Public Sub New()
             DoubleBuffered = True
+            ' It sits on the viewer: taking the focus it would take the viewer's keys.
+            SetStyle(ControlStyles.Selectable, False)
         End Sub
 
         Public Property GIS_Viewer As TGIS_Viewer

@@ -20,6 +20,11 @@ Public Class NavegacaoTests
         GetType(Control).GetMethod(Nome, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {E})
     End Sub
 
+    Private Shared Function Focado(ByVal C As Control) As Control
+        If C.Focused Then Return C
+        Return C.Controls.Cast(Of Control)().Select(AddressOf Focado).FirstOrDefault(Function(X) X IsNot Nothing)
+    End Function
+
     Private Function Centro() As TGIS_Point
         Dim E As TGIS_Extent = F.GIS.VisibleExtent
         Return TGIS_Utils.GisPoint((E.XMin + E.XMax) / 2, (E.YMin + E.YMax) / 2)
@@ -84,14 +89,18 @@ Public Class NavegacaoTests
         Evento(F.GIS, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
         Assert.Equal(1, F.GIS.Zoom, 6)
 
-        Evento(F.GIS, "OnKeyPress", New KeyPressEventArgs("+"c))
+        ' The keys go to the control the click on the map gave the focus to.
+        Clique(80, 80)
+        Dim Foco As Control = Focado(F)
+        Assert.NotNull(Foco)
+        Evento(Foco, "OnKeyPress", New KeyPressEventArgs("+"c))
         Assert.Equal(1.5, F.GIS.Zoom, 6)
+        Evento(Foco, "OnKeyPress", New KeyPressEventArgs("p"c))
+        Assert.Equal(TGIS_ViewerMode.Drag, F.GIS.Mode)
+        Evento(Foco, "OnKeyPress", New KeyPressEventArgs("Z"c))
+        Assert.Equal(TGIS_ViewerMode.Zoom, F.GIS.Mode)
         Evento(F.GisLegenda, "OnKeyPress", New KeyPressEventArgs("-"c))
         Assert.Equal(0.99, F.GIS.Zoom, 6)
-        Evento(F.GIS, "OnKeyPress", New KeyPressEventArgs("p"c))
-        Assert.Equal(TGIS_ViewerMode.Drag, F.GIS.Mode)
-        Evento(F.GIS, "OnKeyPress", New KeyPressEventArgs("Z"c))
-        Assert.Equal(TGIS_ViewerMode.Zoom, F.GIS.Mode)
     End Sub
 
     ''' A click on the minimap centres the main map there, with the zoom kept.
