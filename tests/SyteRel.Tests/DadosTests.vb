@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports SyteRel.Comum
-Imports TatukGIS.NDK
 Imports Xunit
 
 ''' <summary>
