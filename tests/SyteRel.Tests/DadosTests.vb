@@ -8,17 +8,23 @@ Imports Xunit
 ''' </summary>
 Public Class DadosTests
     Inherits JanelaPrincipalTeste
+    Implements IDisposable
 
     ''' A reservoir at (-50,0), a passage node at (0,0) and a demand at (50,0), drawn with the
     ''' toolbar (NumPonto 1, 2, 3), and a result of an earlier calculation.
     Public Sub New()
-        FlagDesenha = Flag.NaoDesenha
         Botao(F.botRes) : Clique(-50, 0)
         Botao(F.botNode) : Clique(0, 0)
         Botao(F.botDem) : Clique(50, 0)
         Botao(F.BtnPointer)
         F.GIS.SaveAll()
         BancoDeTeste.Executa(WorkBco, "INSERT INTO Aloca_ResulDem (Dem) VALUES (3)", "INSERT INTO Qual_ResulPto (NumPto) VALUES (3)")
+    End Sub
+
+    ' The drawing tool is the program's module state: the next test starts without one.
+    Private Sub Fim() Implements IDisposable.Dispose
+        FlagDesenha = Flag.NaoDesenha
+        MyBase.Dispose()
     End Sub
 
     Private Sub Botao(ByVal B As ToolBarButton)

@@ -9,9 +9,12 @@ Imports Xunit
 ''' </summary>
 Public Class RedeTests
     Inherits JanelaPrincipalTeste
+    Implements IDisposable
 
-    Public Sub New()
+    ' The drawing tool is the program's module state: the next test starts without one.
+    Private Sub Fim() Implements IDisposable.Dispose
         FlagDesenha = Flag.NaoDesenha
+        MyBase.Dispose()
     End Sub
 
     Private Sub Botao(ByVal B As ToolBarButton)
