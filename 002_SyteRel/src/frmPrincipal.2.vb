@@ -226,6 +226,8 @@ Partial Public Class frmPrincipal
     Private Sub _MouseUp(ByVal x As Integer, ByVal y As Integer)
         If (Not fMiniMove AndAlso ModifierKeys <> Keys.Control) OrElse GIS.IsEmpty Then Exit Sub
         fMiniMove = False
+        ' A map with nothing on it yet has no extent to keep the view in (as CheckExtent tests it).
+        If TGIS_Utils.GisIsSameExtent(TGIS_Utils.GisNoWorld, GIS.Extent) Then MiniMapRefresh(GIS, GisM) : Exit Sub
         Dim Pt As TGIS_Point = MiniRecalc(GisM.ScreenToMap(TGIS_Utils.Point(x, y)), GIS.Extent)
         Dim Ext As TGIS_Extent = GIS.VisibleExtent
         Dim Dx As Double = (Ext.XMax - Ext.XMin) / 2, Dy As Double = (Ext.YMax - Ext.YMin) / 2

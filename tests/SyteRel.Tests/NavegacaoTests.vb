@@ -106,13 +106,22 @@ Public Class NavegacaoTests
     ''' A click on the minimap centres the main map there, with the zoom kept.
     <Fact>
     Public Sub MiniMapa_CliqueCentraOMapa()
+        ' On the new, empty project there is nowhere to go: the view stays.
+        Dim Antes As TGIS_Point = Centro()
+        Evento(F.GisM, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
+        Evento(F.GisM, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
+        Assert.Equal(Antes.X, Centro().X, 6)
+        Assert.Equal(Antes.Y, Centro().Y, 6)
+
         No("N1", -1000, -1000) : No("N2", 1000, 1000)
         Botao(F.botZoom0)
         F.GIS.Zoom = F.GIS.Zoom * 4
         Dim Zoom As Double = F.GIS.Zoom
         Dim Alvo As TGIS_Point = F.GisM.ScreenToMap(New Point(F.GisM.ClientSize.Width \ 2 + 10, F.GisM.ClientSize.Height \ 2 + 5))
         Dim E As New MouseEventArgs(MouseButtons.Left, 1, F.GisM.ClientSize.Width \ 2 + 10, F.GisM.ClientSize.Height \ 2 + 5, 0)
-        Evento(F.GisM, "OnMouseDown", E)
+        Evento(F.GisM, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
+        Evento(F.GisM, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 5, 4, 0))
+        Evento(F.GisM, "OnMouseMove", E)
         Evento(F.GisM, "OnMouseUp", E)
         Assert.Equal(Alvo.X, Centro().X, 3)
         Assert.Equal(Alvo.Y, Centro().Y, 3)
