@@ -116,6 +116,7 @@ Public Class frmDadRes
                         MessageBox.Show("O volume do reservatório de ver numérico.", _
                                        "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         txtVolRes.Focus()
+                        e.Cancel = True
                         Exit Sub
                     End If
                     _volResh = CDbl(txtVolRes.Text)
@@ -124,6 +125,7 @@ Public Class frmDadRes
                         MessageBox.Show("O coeficiente de aeração deve ser maior que 0 e menor que 1.000.000 (hm3).", _
                                               "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         txtVolRes.Focus()
+                        e.Cancel = True
                         Exit Sub
                     End If
 

@@ -35,21 +35,27 @@ Public Class DadosTests
         Return BancoDeTeste.Valor(WorkBco, Texto)
     End Function
 
-    ''' A right click at (X,0) whose dialog, of type T, gets Preenche then its Ok; any other window
-    ''' is noted and closed.
-    Private Sub Dados(Of T As Form)(ByVal X As Integer, ByVal Preenche As Action(Of T))
-        Dim Feito As Boolean = False
+    ''' A right click at (X,0) whose dialog, of type T, gets Preenche then its Ok; a dialog that
+    ''' stays open (a value refused) is left by Cancel and gives False. Any other window is noted and
+    ''' closed, the top window first.
+    Private Function Dados(Of T As Form)(ByVal X As Integer, ByVal Preenche As Action(Of T)) As Boolean
+        Dim Feito As Boolean = False, Recusado As Boolean = False
         Dialogos(Sub(D)
+                     If D IsNot Application.OpenForms.Cast(Of Form)().Last(Function(Y) Y.Modal AndAlso Y.Visible) Then Return
                      If TypeOf D Is T AndAlso Not Feito Then
                          Feito = True
                          Preenche(CType(D, T))
-                         D.Controls.Find("botOk", True).OfType(Of Button)().First().PerformClick()
+                         D.BeginInvoke(New Action(AddressOf D.Controls.Find("botOk", True).OfType(Of Button)().First().PerformClick))
+                     ElseIf TypeOf D Is T Then
+                         Recusado = True
+                         D.Controls.Find("botCancelar", True).OfType(Of Button)().First().PerformClick()
                      Else
                          Avisos.Add(D.Text) : D.Close()
                      End If
                  End Sub, Sub() Clique(X, 0, MouseButtons.Right))
         Assert.True(Feito)
-    End Sub
+        Return Not Recusado
+    End Function
 
     <Fact>
     Public Sub DadosDoNo_OkGravaEApagaResultados()
@@ -86,6 +92,17 @@ Public Class DadosTests
                                  End Sub)
         Assert.Empty(Avisos)
         Assert.Equal("1900.0|30.0", Sql("SELECT Volume||'|'||Qual_CoefAeracao FROM Tk_Res_FEA"))
+    End Sub
+
+    ''' A volume that is not a number is refused and the dialog stays open to mend it.
+    <Fact>
+    Public Sub DadosDoReservatorio_VolumeInvalidoMantemODialogo()
+        Assert.False(Dados(Of frmDadRes)(-50, Sub(D)
+                                                  D.TxtNome.Text = "Oros"
+                                                  D.txtVolRes.Text = "muito"
+                                              End Sub))
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.Equal("Res_1", Sql("SELECT Nome FROM Tk_Res_FEA"))
     End Sub
 
     <Fact>
