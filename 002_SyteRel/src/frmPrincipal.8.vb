@@ -123,7 +123,8 @@ Partial Public Class frmPrincipal
                                 MenuLayer.MenuItems.Add("-")
                                 MenuLayer.MenuItems.Add("Cancela")
 
-                                MenuLayer.Show(Me, New Point(x, y))
+                                ' x, y are a point of the map, not of the window.
+                                MenuLayer.Show(GIS, New Point(x, y))
                                 MenuLayer = Nothing
                                 Application.DoEvents()
 

@@ -185,9 +185,10 @@ Public Class NavegacaoTests
         Camada("Municipios", TGIS_ShapeType.Polygon, {-20, -20, 80, -20, 80, 80, -20, 80})
         F.CtxMenuPointerInfo.PerformClick()
         ' Mono's menu loop ticks no timer outside Application.Run, but it runs what is posted to the window.
-        Dim Opcoes As String = Nothing
+        Dim Opcoes As String = Nothing, Onde As Point
         F.BeginInvoke(New Action(Sub()
                                      Opcoes = String.Join(",", F.CtxMenuLayers.MenuItems.Cast(Of MenuItem)().Select(Function(M) M.Text))
+                                     Onde = CType(GetType(Menu).GetField("Wnd", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F.CtxMenuLayers), Control).Location
                                      ' As Mono's menu does on a click: it closes, then the item's Click runs.
                                      Dim Menu As Object = GetType(Menu).GetField("tracker", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F.CtxMenuLayers)
                                      Menu.GetType().GetMethod("Deactivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Menu, Nothing)
@@ -195,6 +196,8 @@ Public Class NavegacaoTests
                                  End Sub))
         Clique(0, 0)
         Assert.Equal("Municipios,Bacias,-,Cancela", Opcoes)
+        ' The menu opens where the map was clicked.
+        Assert.Equal(F.GIS.PointToScreen(New Point(F.GIS.ClientSize.Width \ 2, F.GIS.ClientSize.Height \ 2)), Onde)
         Dim Info As frmInfo = Application.OpenForms.OfType(Of frmInfo)().Single()
         Assert.Equal("Bacias", Info.LblNomeLayer.Text)
         Info.Close()
