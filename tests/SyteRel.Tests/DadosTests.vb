@@ -27,10 +27,6 @@ Public Class DadosTests
         MyBase.Dispose()
     End Sub
 
-    Private Sub Botao(ByVal B As ToolBarButton)
-        F.TBar.GetType().GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TBar, {New ToolBarButtonClickEventArgs(B)})
-    End Sub
-
     Private Function Sql(ByVal Texto As String) As Object
         Return BancoDeTeste.Valor(WorkBco, Texto)
     End Function

@@ -52,6 +52,11 @@ Public MustInherit Class JanelaPrincipalTeste
         End Try
     End Sub
 
+    ''' A click on a toolbar button, as TBar hands it to TBar_ButtonClick.
+    Protected Sub Botao(ByVal B As ToolBarButton)
+        F.TBar.GetType().GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TBar, {New ToolBarButtonClickEventArgs(B)})
+    End Sub
+
     ''' A press and release on the map at a point of the map (1 map unit a pixel, all points shifted alike).
     Protected Sub Clique(ByVal X As Integer, ByVal Y As Integer, Optional ByVal Botao As MouseButtons = MouseButtons.Left)
         Dim E As New MouseEventArgs(Botao, 1, F.GIS.ClientSize.Width \ 2 + X, F.GIS.ClientSize.Height \ 2 - Y, 0)

@@ -10,11 +10,6 @@ Imports Xunit
 Public Class NavegacaoTests
     Inherits JanelaPrincipalTeste
 
-    ''' A click on a toolbar button, as TBar raises it.
-    Private Sub Botao(ByVal B As ToolBarButton)
-        F.TBar.GetType().GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TBar, {New ToolBarButtonClickEventArgs(B)})
-    End Sub
-
     ''' A protected On... event raiser of a control.
     Private Shared Sub Evento(ByVal C As Control, ByVal Nome As String, ByVal E As EventArgs)
         GetType(Control).GetMethod(Nome, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {E})

@@ -17,10 +17,6 @@ Public Class RedeTests
         MyBase.Dispose()
     End Sub
 
-    Private Sub Botao(ByVal B As ToolBarButton)
-        F.TBar.GetType().GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TBar, {New ToolBarButtonClickEventArgs(B)})
-    End Sub
-
     ''' A press at (X0,Y0), a move to (X1,Y1) with the button down and the release there.
     Private Sub Arrasta(ByVal X0 As Integer, ByVal Y0 As Integer, ByVal X1 As Integer, ByVal Y1 As Integer)
         Dim W As Integer = F.GIS.ClientSize.Width \ 2, H As Integer = F.GIS.ClientSize.Height \ 2
