@@ -15,10 +15,7 @@ Public Class ArquivoTests
     ''' any other window is noted and closed.
     Private Sub Responde(ByVal Resposta As DialogResult, ByVal Arq As String, ByVal D As Form)
         If D.GetType().DeclaringType Is GetType(CommonDialog) Then
-            ' Mono's file dialog: its name box and its Save button.
-            Dim Campo = Function(Nome As String) GetType(FileDialog).GetField(Nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F.SaveDlg)
-            CType(Campo("fileNameComboBox"), ComboBox).Text = Arq
-            CType(Campo("openSaveButton"), Button).PerformClick()
+            Arquivo(F.SaveDlg, Arq)
         ElseIf D.Text = "Confirme" Then
             D.DialogResult = Resposta
         Else

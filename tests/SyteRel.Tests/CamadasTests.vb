@@ -29,10 +29,7 @@ Public Class CamadasTests
             Lista.SelectedItem = Texto
             D.BeginInvoke(New Action(AddressOf D.Controls.Find(If(TypeOf D Is frmViewLayer, "BotOk", "BotApaga"), True).OfType(Of Button)().First().PerformClick))
         ElseIf D.GetType().DeclaringType Is GetType(CommonDialog) Then
-            ' Mono's file dialog: its name box and its Open button.
-            Dim Campo = Function(Nome As String) GetType(FileDialog).GetField(Nome, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F.OpenDlg)
-            CType(Campo("fileNameComboBox"), ComboBox).Text = Texto
-            CType(Campo("openSaveButton"), Button).PerformClick()
+            Arquivo(F.OpenDlg, Texto)
         ElseIf D.Text = "Confirme" Then
             D.DialogResult = DialogResult.Yes
         Else

@@ -8,7 +8,6 @@ Imports Xunit
 ''' </summary>
 Public Class DadosTests
     Inherits JanelaPrincipalTeste
-    Implements IDisposable
 
     ''' A reservoir at (-50,0), a passage node at (0,0) and a demand at (50,0), drawn with the
     ''' toolbar (NumPonto 1, 2, 3), and a result of an earlier calculation.
@@ -19,12 +18,6 @@ Public Class DadosTests
         Botao(F.BtnPointer)
         F.GIS.SaveAll()
         BancoDeTeste.Executa(WorkBco, "INSERT INTO Aloca_ResulDem (Dem) VALUES (3)", "INSERT INTO Qual_ResulPto (NumPto) VALUES (3)")
-    End Sub
-
-    ' The drawing tool is the program's module state: the next test starts without one.
-    Private Sub Fim() Implements IDisposable.Dispose
-        FlagDesenha = Flag.NaoDesenha
-        MyBase.Dispose()
     End Sub
 
     Private Function Sql(ByVal Texto As String) As Object

@@ -9,15 +9,6 @@ Imports Xunit
 ''' </summary>
 Public Class FerramentasTests
     Inherits JanelaPrincipalTeste
-    Implements IDisposable
-
-    ''' Closes the windows the test left open.
-    Public Shadows Sub Dispose() Implements IDisposable.Dispose
-        For Each Janela As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X IsNot F).ToList()
-            Janela.Close()
-        Next
-        MyBase.Dispose()
-    End Sub
 
     ''' Notes each message box as "title: text" and presses its button; other windows are noted by title and closed.
     Private Sub Anota(ByVal D As Form)

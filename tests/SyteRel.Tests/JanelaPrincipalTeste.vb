@@ -30,7 +30,12 @@ Public MustInherit Class JanelaPrincipalTeste
         F.GIS.Zoom = 1
     End Sub
 
+    ''' Closes the windows a test left open; the drawing tool, module state, is put back to none.
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Janela As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X IsNot F).ToList()
+            Janela.Close()
+        Next
+        FlagDesenha = Flag.NaoDesenha
         flagPrecisaSalvar = False
         If Not F.IsDisposed Then Dialogos(Sub(D) D.DialogResult = DialogResult.No, AddressOf F.Close)
         Directory.Delete(Pasta, True)
@@ -50,6 +55,13 @@ Public MustInherit Class JanelaPrincipalTeste
         Finally
             T.Dispose()
         End Try
+    End Sub
+
+    ''' Answers Mono's file dialog D of Dlg with the file Nome (its name box and its Open/Save button).
+    Protected Sub Arquivo(ByVal Dlg As FileDialog, ByVal Nome As String)
+        Dim Campo = Function(Membro As String) GetType(FileDialog).GetField(Membro, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dlg)
+        CType(Campo("fileNameComboBox"), ComboBox).Text = Nome
+        CType(Campo("openSaveButton"), Button).PerformClick()
     End Sub
 
     ''' A click on a toolbar button, as TBar hands it to TBar_ButtonClick.

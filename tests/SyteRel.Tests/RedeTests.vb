@@ -9,13 +9,6 @@ Imports Xunit
 ''' </summary>
 Public Class RedeTests
     Inherits JanelaPrincipalTeste
-    Implements IDisposable
-
-    ' The drawing tool is the program's module state: the next test starts without one.
-    Private Sub Fim() Implements IDisposable.Dispose
-        FlagDesenha = Flag.NaoDesenha
-        MyBase.Dispose()
-    End Sub
 
     ''' A press at (X0,Y0), a move to (X1,Y1) with the button down and the release there.
     Private Sub Arrasta(ByVal X0 As Integer, ByVal Y0 As Integer, ByVal X1 As Integer, ByVal Y1 As Integer)

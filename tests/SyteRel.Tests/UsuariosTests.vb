@@ -28,11 +28,8 @@ Public Class UsuariosTests
         Pocos = CType(F.GIS.Get("Poços"), TGIS_LayerVector)
     End Sub
 
-    ''' Closes the windows the test left open, and puts back the users' definition.
+    ''' Puts back the users' definition.
     Public Shadows Sub Dispose() Implements IDisposable.Dispose
-        For Each Janela As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X IsNot F).ToList()
-            Janela.Close()
-        Next
         DefUsu = New DefUsuarios : FatorConvDemGrupos = 0 : NomeGrpUsu = Nothing : NomeArea = ""
         MyBase.Dispose()
     End Sub
