@@ -86,6 +86,8 @@ Public Class BancoSQLTests
         Assert.Equal(True, B._Rd("Ativo"))
         Assert.Equal(New DateTime(1990, 1, 2, 3, 4, 5), B._Rd("Nasc"))
         Assert.False(B._Rd.Read())
+        ' A new query closes the open reader (and with it the connection) and runs on a new connection.
+        Assert.Equal(1, CInt(B._Requery(Tp_Retorno.Scalar)))
         B.Dispose()
     End Sub
 
