@@ -112,10 +112,10 @@ Public Class BancoSQL
             ByVal strSql As String, Optional ByVal LimpaPar As Boolean = True) As Boolean
         Try
 
-            _conectar()
             If _Rd IsNot Nothing Then
                 _Rd.Close()
             End If
+            _conectar()
 
             _Com = New SqlCommand
 
@@ -174,7 +174,7 @@ Public Class BancoSQL
                     Return _Com.ExecuteNonQuery
 
                 Case Tp_Retorno.DataSet ' Retorna um DataSet
-                    If _Ds.Tables("tmp") IsNot Nothing Then _Ds.Tables("tmp").Clear()
+                    If _Ds.Tables(TableName) IsNot Nothing Then _Ds.Tables(TableName).Clear()
                     Dim Da As SqlDataAdapter = New SqlDataAdapter(_Com)
                     Da.Fill(_Ds, TableName)
                 Case Tp_Retorno.DataTable ' Retorna um DataTable

@@ -88,6 +88,9 @@ Public Class BancoSQLTests
         Assert.False(B._Rd.Read())
         ' A new query closes the open reader (and with it the connection) and runs on a new connection.
         Assert.Equal(1, CInt(B._Requery(Tp_Retorno.Scalar)))
+        B._Requery(Tp_Retorno.DataReader)
+        B._SetCom(CommandType.Text, "SELECT COUNT(*) FROM Pessoa WHERE Id <= 3")
+        Assert.Equal(3, CInt(B._Requery(Tp_Retorno.Scalar)))
         B.Dispose()
     End Sub
 
@@ -95,9 +98,9 @@ Public Class BancoSQLTests
     Public Sub DataSetEDataTable_PreenchemComOsTiposDasColunas()
         Dim B As New BancoSQL
         B._SetCom(CommandType.Text, "SELECT Id, Nome, Peso, Ativo, Nasc FROM Pessoa WHERE Id <= 3 ORDER BY Id")
-        B._Requery(Tp_Retorno.DataSet)
-        B._Requery(Tp_Retorno.DataSet) ' a tabela "tmp" é limpa antes de encher de novo
-        Assert.Equal(3, B._Ds.Tables("tmp").Rows.Count)
+        B._Requery(Tp_Retorno.DataSet, "P")
+        B._Requery(Tp_Retorno.DataSet, "P") ' a tabela é limpa antes de encher de novo
+        Assert.Equal(3, B._Ds.Tables("P").Rows.Count)
 
         B._Requery(Tp_Retorno.DataTable, "Pessoas")
         Dim Dt As DataTable = B._Dt
