@@ -29,7 +29,7 @@ Public Module Criptografia
             Dim senha() As Byte                         'Array com a senha a Criptografar
             Dim sai As String                           'Entrada a ser Criptografada
 
-            key = System.Text.Encoding.UTF8.GetBytes(chave)
+            Dim key() As Byte = System.Text.Encoding.UTF8.GetBytes(chave)
             Try
                 senha = System.Text.Encoding.UTF8.GetBytes(Valor)
                 Dim ms As New MemoryStream
@@ -69,7 +69,7 @@ Public Module Criptografia
             Dim senha(Valor.Length) As Byte                     'Array com a senha a Decriptografar
             Dim sai As String                                   'Entrada a ser DeCriptografada
 
-            key = System.Text.Encoding.UTF8.GetBytes(chave)
+            Dim key() As Byte = System.Text.Encoding.UTF8.GetBytes(chave)
 
             Try
                 senha = Convert.FromBase64String(Valor)

@@ -9,6 +9,10 @@ Public Class CriptografiaTests
         Assert.NotEqual("Texto secreto", Cifrado)
         Assert.Equal("Texto secreto", Decripta("chave123", Cifrado))
         Assert.NotEqual("Texto secreto", Decripta("outra123", Cifrado))
+        ' uma chave curta não estraga as chamadas seguintes, e o cifrado de uma chave de 8 bytes fica o mesmo
+        Assert.Equal("Erro", Encripta("abc", "x"))
+        Assert.Equal(Cifrado, Encripta("chave123", "Texto secreto"))
+        Assert.Equal("UK10P1tWiiEzeXMZkhrB5A==", Cifrado)
     End Sub
 
     <Fact>
