@@ -44,9 +44,7 @@ Public Class Email
             Email.From = Remente
 
             'Usei ISO-8859-1 para me adequar ao formato do Exchange
-            Email.Headers.Add("Charset", "ISO-8859-1")
-            Email.Headers.Add("Content-Type", "text/plain")
-            Email.Headers.Add("ContentTransferEncoding", "Quoted-Printable")
+            Email.BodyEncoding = System.Text.Encoding.GetEncoding("ISO-8859-1")
 
             Dim SMTP As New SmtpClient(ServidorSMTP, PortaSMTP)
             SMTP.Send(Email)

@@ -18,13 +18,16 @@ Public Class EmailTests
         Dim Servidor As SimpleSmtpServer = SimpleSmtpServer.Start(Porta)
         Try
             Dim Para As New List(Of MailAddress) From {New MailAddress("a@exemplo.com.br"), New MailAddress("b@exemplo.com.br")}
-            Call New Email().EnviaEmail("corpo um", "Assunto um", Para, New MailAddress("de@exemplo.com.br"), False, "127.0.0.1", Porta)
+            Call New Email().EnviaEmail("<p>ação</p>", "Assunto um", Para, New MailAddress("de@exemplo.com.br"), True, "127.0.0.1", Porta)
             FuncoesComuns.EnviaEmail(New List(Of String) From {"c@exemplo.com.br"}, "de@exemplo.com.br", "<b>corpo dois</b>", "Assunto dois", "127.0.0.1", Porta, True)
 
             Assert.Equal(2, Servidor.ReceivedEmailCount)
             Dim M1 = Servidor.ReceivedEmail.First(Function(m) m.Subject = "Assunto um")
             Dim M2 = Servidor.ReceivedEmail.First(Function(m) m.Subject = "Assunto dois")
             Assert.Equal(2, M1.ToAddresses.Length)
+            ' um só Content-Type, o do HTML, com o charset
+            Assert.Equal(M1.Data.IndexOf("Content-Type:"), M1.Data.LastIndexOf("Content-Type:"))
+            Assert.Contains("Content-Type: text/html; charset=iso-8859-1", M1.Data)
             Assert.Equal("de@exemplo.com.br", M1.FromAddress.Address)
             Assert.Equal("c@exemplo.com.br", M2.ToAddresses(0).Address)
             Assert.Contains("corpo dois", M2.MessageParts(0).BodyData)
