@@ -463,7 +463,7 @@ Public Class FuncoesComuns
     '--------------------------------------------------------------------------
     Dim GD As Double
     Dim Graus As Integer = Math.Floor(GMS)
-    Dim Minutos As Integer = Math.Floor((GMS - Graus) * 100)
+    Dim Minutos As Integer = Math.Floor(Math.Round((GMS - Graus) * 100, 6))
     Dim Segundos As Double = (GMS - Graus - Minutos / 100) * 10000
     GD = Graus + Minutos / 60 + Segundos / 3600
 

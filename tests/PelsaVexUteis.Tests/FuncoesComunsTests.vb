@@ -33,8 +33,8 @@ Public Class FuncoesComunsTests
 
     <Fact>
     Public Sub GMStoGD_FormataTam_TrocaAcento()
-        Assert.Equal(10.5, FuncoesComuns.GMStoGD(10.3), 9)
         Assert.Equal(45 + 15 / 60 + 30 / 3600, FuncoesComuns.GMStoGD(45.153), 9)
+        Assert.Equal(10 + 29 / 60, FuncoesComuns.GMStoGD(10.29), 9)
         Assert.Equal("512 B", FuncoesComuns.FormataTam(512))
         Assert.Equal("1.50 KB", FuncoesComuns.FormataTam(1536).Replace(",", "."))
         Assert.Equal("2.00 MB", FuncoesComuns.FormataTam(2 * 1024 * 1024).Replace(",", "."))
