@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Linq
 Imports System.Data.OleDb
 Imports TatukGIS.NDK
 Imports SyteRel.Comum
@@ -76,20 +75,58 @@ Partial Public Class frmPrincipal
 
     ''' <summary>
     ''' Saves the open project into NomeBcoAcqua: the edits of every layer, Tk_G into the row of
-    ''' Tk_Gerais (one column per field of t_Gerais), then a copy of the work database. The four
+    ''' Tk_Gerais (the columns LeGeraisDoWorkBco reads), then a copy of the work database. The four
     ''' network layers leave both maps first, releasing the file; fncSalvaProjeto adds them again.
     ''' </summary>
     Friend Sub SalvaProjeto(ByVal GisV As TGIS_ViewerWnd, ByVal GisMini As TGIS_ViewerWnd)
         GisV.SaveAll()
 
-        Dim Campos() As Reflection.FieldInfo = GetType(t_Gerais).GetFields()
         Dim Cnx As New OleDbConnection(CnxString)
         Cnx.Open()
         Dim Cmd As New OleDbCommand("UPDATE Tk_Gerais SET " & _
-            String.Join(", ", Array.ConvertAll(Campos, Function(F) F.Name & " = ?")), Cnx)
-        For Each F As Reflection.FieldInfo In Campos
-            Cmd.Parameters.AddWithValue("@" & F.Name, F.GetValue(Tk_G))
-        Next
+            "Versao = ?, ComLabel = ?, IconSize = ?, LastNumPto = ?, TemResulAloca = ?, " & _
+            "TemResulQual = ?, Qual_CalcColi = ?, Qual_CalcFosf = ?, Qual_CalcDBO = ?, " & _
+            "Qual_CalcOD = ?, Qual_CalcTDS = ?, Qual_CalcAlgas = ?, Qual_CalcNitro = ?, " & _
+            "Qual_ConcColi = ?, Qual_ConcFosf = ?, Qual_ConcDBO = ?, Qual_ConcOD = ?, " & _
+            "Qual_ConcTDS = ?, Qual_ConcAlgas = ?, Qual_ConcNitro = ?, Qual_ConcAmonia = ?, " & _
+            "Qual_ConcNitri = ?, Qual_ConcNitra = ?, Qual_ConcTemp = ?, Qual_CalcVeloc = ?, " & _
+            "DE_AutoPopSize = ?, DE_MaxGen = ?, DE_CR = ?, DE_F = ?, DE_PopSize = ?, " & _
+            "DE_Strategy = ?, FlagUsaOFK = ?, DE_RestricoesLinks = ?", Cnx)
+        With Cmd.Parameters
+            .AddWithValue("@Versao", Tk_G.Versao)
+            .AddWithValue("@ComLabel", Tk_G.ComLabel)
+            .AddWithValue("@IconSize", Tk_G.IconSize)
+            .AddWithValue("@LastNumPto", Tk_G.LastNumPto)
+            .AddWithValue("@TemResulAloca", Tk_G.TemResulAloca)
+            .AddWithValue("@TemResulQual", Tk_G.TemResulQual)
+            .AddWithValue("@Qual_CalcColi", Tk_G.Qual_CalcColi)
+            .AddWithValue("@Qual_CalcFosf", Tk_G.Qual_CalcFosf)
+            .AddWithValue("@Qual_CalcDBO", Tk_G.Qual_CalcDBO)
+            .AddWithValue("@Qual_CalcOD", Tk_G.Qual_CalcOD)
+            .AddWithValue("@Qual_CalcTDS", Tk_G.Qual_CalcTDS)
+            .AddWithValue("@Qual_CalcAlgas", Tk_G.Qual_CalcAlgas)
+            .AddWithValue("@Qual_CalcNitro", Tk_G.Qual_CalcNitro)
+            .AddWithValue("@Qual_ConcColi", Tk_G.Qual_ConcColi)
+            .AddWithValue("@Qual_ConcFosf", Tk_G.Qual_ConcFosf)
+            .AddWithValue("@Qual_ConcDBO", Tk_G.Qual_ConcDBO)
+            .AddWithValue("@Qual_ConcOD", Tk_G.Qual_ConcOD)
+            .AddWithValue("@Qual_ConcTDS", Tk_G.Qual_ConcTDS)
+            .AddWithValue("@Qual_ConcAlgas", Tk_G.Qual_ConcAlgas)
+            .AddWithValue("@Qual_ConcNitro", Tk_G.Qual_ConcNitro)
+            .AddWithValue("@Qual_ConcAmonia", Tk_G.Qual_ConcAmonia)
+            .AddWithValue("@Qual_ConcNitri", Tk_G.Qual_ConcNitri)
+            .AddWithValue("@Qual_ConcNitra", Tk_G.Qual_ConcNitra)
+            .AddWithValue("@Qual_ConcTemp", Tk_G.Qual_ConcTemp)
+            .AddWithValue("@Qual_CalcVeloc", Tk_G.Qual_CalcVeloc)
+            .AddWithValue("@DE_AutoPopSize", Tk_G.DE_AutoPopSize)
+            .AddWithValue("@DE_MaxGen", Tk_G.DE_MaxGen)
+            .AddWithValue("@DE_CR", Tk_G.DE_CR)
+            .AddWithValue("@DE_F", Tk_G.DE_F)
+            .AddWithValue("@DE_PopSize", Tk_G.DE_PopSize)
+            .AddWithValue("@DE_Strategy", Tk_G.DE_Strategy)
+            .AddWithValue("@FlagUsaOFK", Tk_G.FlagUsaOFK)
+            .AddWithValue("@DE_RestricoesLinks", Tk_G.DE_RestricoesLinks)
+        End With
         Cmd.ExecuteNonQuery()
         Cmd.Dispose()
         Cnx.Close()
@@ -138,46 +175,48 @@ Partial Public Class frmPrincipal
 
         Try
             Modelo.Open()
-            Dim Tabelas As New List(Of String()), Colunas As New List(Of String)
-            Rd = New OleDbCommand("SELECT name, sql FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%'", Modelo).ExecuteReader
-            While Rd.Read
-                Tabelas.Add(New String() {Rd.GetString(0), Rd.GetString(1)})
-            End While
-            Rd.Close()
-            For Each Tabela As String() In Tabelas
-                Colunas.Clear()
-                Rd = New OleDbCommand("PRAGMA table_info([" & Tabela(0) & "])", Cnx).ExecuteReader
-                While Rd.Read
-                    Colunas.Add(Rd.GetString(1).ToUpper)
-                End While
-                Rd.Close()
-                If Colunas.Count = 0 Then
-                    ' Missing table: the template's own definition and rows.
-                    Call New OleDbCommand(Tabela(1), Cnx).ExecuteNonQuery()
-                    Rd = New OleDbCommand("SELECT * FROM [" & Tabela(0) & "]", Modelo).ExecuteReader
+            For Each Tabela As DataRow In Modelo.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"}).Rows
+                Dim Nome As String = CStr(Tabela("TABLE_NAME"))
+                Dim Restricao() As Object = New Object() {Nothing, Nothing, Nome, Nothing}
+                Dim ColModelo As DataTable = Modelo.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, Restricao)
+                Dim ColProjeto As DataTable = Cnx.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, Restricao)
+                If ColProjeto.Rows.Count = 0 Then
+                    ' Missing table: the template's columns and rows.
+                    Dim Defs As String = ""
+                    For Each Col As DataRow In ColModelo.Rows
+                        If Defs <> "" Then Defs &= ", "
+                        Defs &= "[" & CStr(Col("COLUMN_NAME")) & "] " & DefColunaJet(Col)
+                    Next
+                    Call New OleDbCommand("CREATE TABLE [" & Nome & "] (" & Defs & ")", Cnx).ExecuteNonQuery()
+                    Rd = New OleDbCommand("SELECT * FROM [" & Nome & "]", Modelo).ExecuteReader
                     While Rd.Read
-                        Dim Ins As New OleDbCommand("INSERT INTO [" & Tabela(0) & "] VALUES (" & _
-                            String.Join(", ", Enumerable.Repeat("?", Rd.FieldCount)) & ")", Cnx)
+                        Dim Colunas As String = "", Marcas As String = ""
+                        Dim Ins As New OleDbCommand("", Cnx)
                         For i As Integer = 0 To Rd.FieldCount - 1
+                            If i > 0 Then Colunas &= ", " : Marcas &= ", "
+                            Colunas &= "[" & Rd.GetName(i) & "]"
+                            Marcas &= "?"
                             Ins.Parameters.AddWithValue("@" & i, Rd.GetValue(i))
                         Next
+                        Ins.CommandText = "INSERT INTO [" & Nome & "] (" & Colunas & ") VALUES (" & Marcas & ")"
                         Ins.ExecuteNonQuery()
                     End While
                     Rd.Close()
                 Else
-                    ' Missing columns: the template's type and default (cid, name, type, notnull, dflt_value, pk).
-                    Rd = New OleDbCommand("PRAGMA table_info([" & Tabela(0) & "])", Modelo).ExecuteReader
-                    While Rd.Read
-                        If Not Colunas.Contains(Rd.GetString(1).ToUpper) Then
-                            Call New OleDbCommand("ALTER TABLE [" & Tabela(0) & "] ADD COLUMN [" & Rd.GetString(1) & "] " & _
-                                Rd.GetString(2) & If(Rd.IsDBNull(4), "", " DEFAULT " & CStr(Rd.GetValue(4))), Cnx).ExecuteNonQuery()
+                    ' Missing columns: the template's type and default, which the rows already there take too.
+                    For Each Col As DataRow In ColModelo.Rows
+                        Dim Coluna As String = CStr(Col("COLUMN_NAME"))
+                        If ColProjeto.Select("COLUMN_NAME = '" & Coluna & "'").Length = 0 Then
+                            Call New OleDbCommand("ALTER TABLE [" & Nome & "] ADD COLUMN [" & Coluna & "] " & DefColunaJet(Col), Cnx).ExecuteNonQuery()
+                            If CBool(Col("COLUMN_HASDEFAULT")) Then
+                                Call New OleDbCommand("UPDATE [" & Nome & "] SET [" & Coluna & "] = " & CStr(Col("COLUMN_DEFAULT")), Cnx).ExecuteNonQuery()
+                            End If
                         End If
-                    End While
-                    Rd.Close()
+                    Next
                 End If
             Next
-            If Not TemLinha Then Call New OleDbCommand("INSERT INTO Tk_Gerais DEFAULT VALUES", Cnx).ExecuteNonQuery()
             Dim Cmd As New OleDbCommand("UPDATE Tk_Gerais SET Versao = ?", Cnx)
+            If Not TemLinha Then Cmd.CommandText = "INSERT INTO Tk_Gerais (Versao) VALUES (?)"
             Cmd.Parameters.AddWithValue("@Versao", VersaoBcoSyteRel)
             Cmd.ExecuteNonQuery()
             Return True
@@ -190,6 +229,30 @@ Partial Public Class frmPrincipal
             Modelo.Close()
             Cnx.Close()
         End Try
+    End Function
+
+    ''' <summary>
+    ''' A column of the Columns schema rowset in Jet DDL: its type and, when it has one, its default.
+    ''' </summary>
+    Private Shared Function DefColunaJet(ByVal Col As DataRow) As String
+        Dim Def As String
+        Select Case CInt(Col("DATA_TYPE"))
+            Case OleDbType.Boolean : Def = "BIT"
+            Case OleDbType.UnsignedTinyInt : Def = "TINYINT"
+            Case OleDbType.SmallInt : Def = "SMALLINT"
+            Case OleDbType.Integer : Def = "INT"
+            Case OleDbType.Single : Def = "REAL"
+            Case OleDbType.Double : Def = "DOUBLE"
+            Case OleDbType.Binary : Def = "IMAGE"
+            Case Else
+                If CLng(Col("CHARACTER_MAXIMUM_LENGTH")) > 0 Then
+                    Def = "VARCHAR(" & CStr(Col("CHARACTER_MAXIMUM_LENGTH")) & ")"
+                Else
+                    Def = "LONGTEXT"
+                End If
+        End Select
+        If CBool(Col("COLUMN_HASDEFAULT")) Then Def &= " DEFAULT " & CStr(Col("COLUMN_DEFAULT"))
+        Return Def
     End Function
 
 #End Region
@@ -258,7 +321,11 @@ Partial Public Class frmPrincipal
         Dim Gravou As Boolean
         Me.Cursor = Cursors.WaitCursor
         Try
-            LayVecto.Name = If(Tipo = 0, PelsaVex.Uteis.InputBox.Show("Forneça um nome para este novo layer.", "Nome do layer", "").Text, PrefixGrpUsu)
+            If Tipo = 0 Then
+                LayVecto.Name = PelsaVex.Uteis.InputBox.Show("Forneça um nome para este novo layer.", "Nome do layer", "").Text
+            Else
+                LayVecto.Name = PrefixGrpUsu
+            End If
             For i As Integer = 0 To GIS.Items.Count - 1
                 Lay = TryCast(GIS.Items.Items(i), TGIS_LayerVector)
                 If Lay IsNot Nothing AndAlso Lay.Active Then

@@ -46,6 +46,74 @@ Namespace Global.System.Data.OleDb
             Interna = Cnx
         End Sub
 
+        ''' <summary>
+        ''' Jet's Tables rowset (TABLE_NAME, TABLE_TYPE: every table of the file is a "TABLE") or Columns
+        ''' rowset (TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, COLUMN_HASDEFAULT, COLUMN_DEFAULT, DATA_TYPE
+        ''' as the OleDbType of the declared type, CHARACTER_MAXIMUM_LENGTH of a text), read from SQLite;
+        ''' restrictions(2), when given, is the one table.
+        ''' </summary>
+        Public Function GetOleDbSchemaTable(schema As Guid, restrictions As Object()) As DataTable
+            Dim Rowset As New DataTable
+            Rowset.Columns.Add("TABLE_NAME", GetType(String))
+            If schema = OleDbSchemaGuid.Tables Then
+                Rowset.Columns.Add("TABLE_TYPE", GetType(String))
+            Else
+                Rowset.Columns.Add("COLUMN_NAME", GetType(String))
+                Rowset.Columns.Add("ORDINAL_POSITION", GetType(Long))
+                Rowset.Columns.Add("COLUMN_HASDEFAULT", GetType(Boolean))
+                Rowset.Columns.Add("COLUMN_DEFAULT", GetType(String))
+                Rowset.Columns.Add("DATA_TYPE", GetType(Integer))
+                Rowset.Columns.Add("CHARACTER_MAXIMUM_LENGTH", GetType(Long))
+            End If
+            Dim Tabelas As New List(Of String)
+            Using Cmd As New SqliteCommand("SELECT name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%' ORDER BY name", Interna)
+                Using Rd As SqliteDataReader = Cmd.ExecuteReader()
+                    While Rd.Read()
+                        If restrictions Is Nothing OrElse restrictions(2) Is Nothing OrElse
+                           String.Equals(CStr(restrictions(2)), Rd.GetString(0), StringComparison.OrdinalIgnoreCase) Then Tabelas.Add(Rd.GetString(0))
+                    End While
+                End Using
+            End Using
+            For Each Tabela As String In Tabelas
+                If schema = OleDbSchemaGuid.Tables Then
+                    Rowset.Rows.Add(Tabela, "TABLE")
+                    Continue For
+                End If
+                ' cid, name, type, notnull, dflt_value, pk
+                Using Cmd As New SqliteCommand("PRAGMA table_info([" & Tabela & "])", Interna)
+                    Using Rd As SqliteDataReader = Cmd.ExecuteReader()
+                        While Rd.Read()
+                            Dim Tipo As String = Rd.GetString(2).ToUpperInvariant()
+                            Dim Tam As Object = DBNull.Value
+                            Dim TipoOleDb As OleDbType = OleDbType.WChar
+                            If Tipo.Contains("BOOL") OrElse Tipo = "BIT" Then
+                                TipoOleDb = OleDbType.Boolean
+                            ElseIf Tipo.Contains("TINYINT") Then
+                                TipoOleDb = OleDbType.UnsignedTinyInt
+                            ElseIf Tipo.Contains("SMALLINT") Then
+                                TipoOleDb = OleDbType.SmallInt
+                            ElseIf Tipo.Contains("INT") Then
+                                TipoOleDb = OleDbType.Integer
+                            ElseIf Tipo = "REAL" Then
+                                TipoOleDb = OleDbType.Single
+                            ElseIf Tipo.Contains("DOUB") OrElse Tipo.Contains("FLOAT") Then
+                                TipoOleDb = OleDbType.Double
+                            ElseIf Tipo = "BLOB" OrElse Tipo = "IMAGE" Then
+                                TipoOleDb = OleDbType.Binary
+                            Else
+                                ' a text; no length is a memo, as Jet gives it
+                                Dim M As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(Tipo, "\((\d+)\)")
+                                Tam = If(M.Success, CLng(M.Groups(1).Value), 0L)
+                            End If
+                            Rowset.Rows.Add(Tabela, Rd.GetString(1), Rd.GetInt64(0) + 1, Not Rd.IsDBNull(4),
+                                            If(Rd.IsDBNull(4), Nothing, Rd.GetString(4)), CInt(TipoOleDb), Tam)
+                        End While
+                    End Using
+                End Using
+            Next
+            Return Rowset
+        End Function
+
         Public Function BeginTransaction(isolationLevel As IsolationLevel) As OleDbTransaction
             Return New OleDbTransaction(Interna.BeginTransaction(isolationLevel))
         End Function
@@ -61,6 +129,12 @@ Namespace Global.System.Data.OleDb
         Public Sub Dispose() Implements IDisposable.Dispose
             Close()
         End Sub
+    End Class
+
+    ''' <summary>The two schema rowsets GetOleDbSchemaTable answers (Mono's own class leaves them empty).</summary>
+    Public NotInheritable Class OleDbSchemaGuid
+        Public Shared ReadOnly Tables As New Guid("c8b52229-5cf3-11ce-ade5-00aa0044773d")
+        Public Shared ReadOnly Columns As New Guid("c8b52214-5cf3-11ce-ade5-00aa0044773d")
     End Class
 
     Public Class OleDbTransaction
