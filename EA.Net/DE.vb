@@ -54,36 +54,19 @@ Public Class DE
                         r(k) = rnd.Next(NP)
                     Loop While r(k) = i OrElse Array.IndexOf(r, r(k), 0, k) >= 0
                 Next
-                Dim x = pop(i), a = pop(r(0)), b = pop(r(1)), e = pop(r(2)), g = pop(r(3)), h = pop(r(4))
-                Dim best = vMelhor
-                Dim mutante = Function(j As Integer) As Double
-                                  Dim v As Double
-                                  Select Case esquema
-                                      Case 1 : v = best(j) + c.F * (a(j) - b(j))
-                                      Case 2 : v = a(j) + c.F * (b(j) - e(j))
-                                      Case 3 : v = x(j) + c.F * (best(j) - x(j)) + c.F * (a(j) - b(j))
-                                      Case 4 : v = best(j) + c.F * (a(j) + b(j) - e(j) - g(j))
-                                      Case Else : v = h(j) + c.F * (a(j) + b(j) - e(j) - g(j))
-                                  End Select
-                                  ' Out of bounds: a random point between the target's value and the bound
-                                  ' crossed, so members can close in on a bound without piling up on it.
-                                  If v < XLower(j) Then v = XLower(j) + rnd.NextDouble() * (x(j) - XLower(j))
-                                  If v > XUpper(j) Then v = XUpper(j) - rnd.NextDouble() * (XUpper(j) - x(j))
-                                  Return v
-                              End Function
-
+                Dim x = pop(i)
                 Dim trial = CType(x.Clone(), Double())
                 Dim jr = rnd.Next(D)
                 If binomial Then
                     ' Each component with probability CR, plus one forced.
                     For j = 0 To D - 1
-                        If j = jr OrElse rnd.NextDouble() < c.CR Then trial(j) = mutante(j)
+                        If j = jr OrElse rnd.NextDouble() < c.CR Then trial(j) = Mutante(j, x, pop, r, esquema, c.F, rnd)
                     Next
                 Else
                     ' Consecutive components from a random start while rand < CR.
                     Dim L = 0
                     Do
-                        trial(jr) = mutante(jr)
+                        trial(jr) = Mutante(jr, x, pop, r, esquema, c.F, rnd)
                         jr = (jr + 1) Mod D
                         L += 1
                     Loop While L < D AndAlso rnd.NextDouble() < c.CR
@@ -104,6 +87,28 @@ Public Class DE
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' Component j of the mutant for the target x, from the members pop(r(0..4)) and the best vector
+    ''' under the scheme (1..5).
+    ''' </summary>
+    Private Function Mutante(ByVal j As Integer, ByVal x() As Double, ByVal pop()() As Double, ByVal r() As Integer,
+                             ByVal esquema As Integer, ByVal F As Double, ByVal rnd As Random) As Double
+        Dim a = pop(r(0)), b = pop(r(1)), e = pop(r(2)), g = pop(r(3)), h = pop(r(4))
+        Dim v As Double
+        Select Case esquema
+            Case 1 : v = vMelhor(j) + F * (a(j) - b(j))
+            Case 2 : v = a(j) + F * (b(j) - e(j))
+            Case 3 : v = x(j) + F * (vMelhor(j) - x(j)) + F * (a(j) - b(j))
+            Case 4 : v = vMelhor(j) + F * (a(j) + b(j) - e(j) - g(j))
+            Case Else : v = h(j) + F * (a(j) + b(j) - e(j) - g(j))
+        End Select
+        ' Out of bounds: a random point between the target's value and the bound
+        ' crossed, so members can close in on a bound without piling up on it.
+        If v < XLower(j) Then v = XLower(j) + rnd.NextDouble() * (x(j) - XLower(j))
+        If v > XUpper(j) Then v = XUpper(j) - rnd.NextDouble() * (XUpper(j) - x(j))
+        Return v
+    End Function
 
     Private Sub Guarda(ByVal x() As Double, ByVal f As Double, ByVal cons As Double)
         vMelhor = CType(x.Clone(), Double())

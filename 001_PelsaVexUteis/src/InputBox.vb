@@ -49,7 +49,8 @@ Public Class InputBox
         Using F As New InputBox(Prompt, Titulo, Padrao)
             Dim Res As New InputBoxResult
             Res.ReturnCode = F.ShowDialog()
-            Res.Text = If(Res.ReturnCode = DialogResult.OK, F.TxtResposta.Text, "")
+            Res.Text = ""
+            If Res.ReturnCode = DialogResult.OK Then Res.Text = F.TxtResposta.Text
             Return Res
         End Using
     End Function

@@ -163,7 +163,9 @@ Public Class frmDadLnk
             Dim Sets As New List(Of String)
             For q = 0 To 4
                 ' ComprGeo (first row of the first grid) is not written.
-                For l = If(q = 0, 1, 0) To Colunas(q).Length - 1
+                Dim Ini As Integer = 0
+                If q = 0 Then Ini = 1
+                For l = Ini To Colunas(q).Length - 1
                     Sets.Add(Colunas(q)(l) & " = ?")
                     With Spr(q).Sheets(0).Cells(l, 0)
                         If Combo(Colunas(q)(l)) Is Nothing Then
@@ -210,7 +212,11 @@ Public Class frmDadLnk
     Private Sub Txt_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) _
             Handles TxtNome.KeyPress, TxtQref.KeyPress, TxtQrestr.KeyPress
         ' 2 lets text through, 1 numbers only (Aloca_MdRotinas.ObjKeyPress).
-        e.Handled = Aloca_MdRotinas.ObjKeyPress(e.KeyChar, If(sender Is TxtNome, 2, 1))
+        If sender Is TxtNome Then
+            e.Handled = Aloca_MdRotinas.ObjKeyPress(e.KeyChar, 2)
+        Else
+            e.Handled = Aloca_MdRotinas.ObjKeyPress(e.KeyChar, 1)
+        End If
     End Sub
 
 End Class

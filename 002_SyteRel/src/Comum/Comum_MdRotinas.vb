@@ -198,7 +198,11 @@ Module Comum_MdRotinas
         Dim Manual As Boolean = (Formula = CellCmbDboOdFormulaK2.Items(4))
         With Plan.Cells(Lin, Col)
             .Locked = Not Manual
-            .BackColor = If(Manual, Color.White, Color.FromArgb(255, 255, 204))
+            If Manual Then
+                .BackColor = Color.White
+            Else
+                .BackColor = Color.FromArgb(255, 255, 204)
+            End If
         End With
     End Sub
 
@@ -217,7 +221,12 @@ Module Comum_MdRotinas
             Dim Txt As New System.Text.StringBuilder
             For l = Sel(0).Row To Sel(0).Row + Sel(0).RowCount - 1
                 For c = 0 To Plan.ColumnCount - 1
-                    Txt.Append(Plan.Cells(l, c).Text).Append(If(c < Plan.ColumnCount - 1, vbTab, vbCrLf))
+                    Txt.Append(Plan.Cells(l, c).Text)
+                    If c < Plan.ColumnCount - 1 Then
+                        Txt.Append(vbTab)
+                    Else
+                        Txt.Append(vbCrLf)
+                    End If
                 Next
             Next
             Clipboard.SetText(Txt.ToString)
