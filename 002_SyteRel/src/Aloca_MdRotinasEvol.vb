@@ -530,11 +530,11 @@ Public Class Aloca_MdRotinasEvol
                     Node.FO = 0
                 End If
 
-                ' Demand balance: inflows + Lanc + Qnat must equal supply plus outflows, since
+                ' Demand balance: inflows + Qnat must equal supply plus outflows, since
                 ' FO2 is already negative. For example, in 6, out 2, Qnat 1 and supply 5 give
                 ' 0. A gap above Erro is weighted by PesoBalNo, and the node's whole FO,
                 ' deficit term included, goes into Cons.
-                temp = Math.Abs(Node.FO1 + Node.FO2 + Node.Node.Lanc + Node.Node.Qnat - QLink(Node.Node.idEvol))
+                temp = Math.Abs(Node.FO1 + Node.FO2 + Node.Node.Qnat - QLink(Node.Node.idEvol))
                 If temp > Erro Then
                     Node.FO += temp * PesoBalNo
                     Cons = Cons + Node.FO
@@ -661,13 +661,12 @@ Public Class Aloca_MdRotinasEvol
                         Next
                         SomaQnatRef = SomaQnatRef + MatrizProblema(idLnk).Node.Qnat
                         ' Deficit counts supply and Qreg against demand: Dem 10, supply 5 and
-                        ' Qreg 0 give 5. The supply already includes Qnat (the node balance in
-                        ' FO), so Qnat is not taken off again.
+                        ' Qreg 0 give 5.
                         .Deficit = .Demanda - de.vMelhor(MatrizProblema(idLnk).Node.idEvol) - MatrizProblema(idLnk).Node.Qreg
                         .VazNat = MatrizProblema(idLnk).Node.Qnat
                         .VazAflu = SomaQnatRef
-                        ' What passes on is inflow plus Qnat minus supply: 6 + 2 − 5 = 3.
-                        .TransfPara = SomaQnatRef - de.vMelhor(MatrizProblema(idLnk).Node.idEvol)
+                        ' The return sent to PtoLanc in FO: supply 8, Lanc 2 and Dem 10 give 1.6.
+                        If MatrizProblema(idLnk).Node.PtoLanc > 0 Then .TransfPara = de.vMelhor(MatrizProblema(idLnk).Node.idEvol) * MatrizProblema(idLnk).Node.Lanc / .Demanda
                         SomaQnatRef = 0
                         For idx As Integer = 0 To MatrizProblema(idLnk).ArrayLinkSub.Count - 1
                             SomaQnatRef = SomaQnatRef + de.vMelhor(MatrizProblema(idLnk).ArrayLinkSub(idx).idEvol)

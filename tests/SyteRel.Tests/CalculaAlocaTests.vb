@@ -158,6 +158,25 @@ Public Class CalculaAlocaEvolTests
         Assert.Equal(2L, BancoDeTeste.Valor(NomeBcoAcqua, "SELECT COUNT(*) FROM Aloca_ResulDem"))
     End Sub
 
+    ' R1 (Qreg 10) -> N2 -> D3 (6) -> D4 (4, returns 1 to N5) -> N5 -> D6 (5; link 5 brings 2) -> N7.
+    ' Each demand's supply is what it takes from its links, and it discharges only its return.
+    <Fact>
+    Public Sub Calcular_DeficitELancamentoFechamOBalancoDasDemandas()
+        BancoDeTeste.Executa(WorkBco,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 10)",
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1), (2, 'N5', 5, 1), (3, 'N7', 7, 1)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, Lanc, PtoLanc) VALUES " &
+                "(1, 'D3', 3, 3, 6, 0, 0), (2, 'D4', 4, 3, 4, 1, 5), (3, 'D6', 6, 3, 5, 0, 0)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 3, 0), " &
+                "(3, 'L3', 3, 4, 0), (4, 'L4', 4, 5, 0), (5, 'L5', 5, 6, 2), (6, 'L6', 6, 7, 0)")
+        Tk_G.FlagUsaOFK = False
+        Tk_G.DE_MaxGen = 2000
+        Calcular()
+
+        Assert.InRange(CDbl(BancoDeTeste.Valor(WorkBco, "SELECT MAX(ABS(Demanda - Deficit - VazAflu + VazEflu) + " &
+            "ABS(TransfPara - (Demanda - Deficit) * Lanc / Demanda)) FROM Aloca_ResulDem JOIN Tk_Dem_FEA ON NumPonto = Aloca_ResulDem.Dem")), 0, 0.01)
+    End Sub
+
     <Fact>
     Public Sub Calcular_ReservatorioComDoisLinksDeSaidaAvisaENaoCalcula()
         BancoDeTeste.Executa(WorkBco,
