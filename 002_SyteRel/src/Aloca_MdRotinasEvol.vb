@@ -495,11 +495,11 @@ Public Class Aloca_MdRotinasEvol
                 ' charge is linear: Qrestr 4 and flow 2.5 add 1.5 × PesoBalRest. Shortfalls up
                 ' to Erro are ignored.
                 If linkAdd.Qrestr > 0 _
-                AndAlso DadNlnk(linkAdd.idEvol + 1).FORest = 0 _
+                AndAlso DadNlnk(NumLnkArqDados(linkAdd.idEvol + 1)).FORest = 0 _
                 AndAlso PesoBalRest > 0 _
                 AndAlso QLink(linkAdd.idEvol) < linkAdd.Qrestr Then
-                    DadNlnk(linkAdd.idEvol + 1).FORest = 1
-                    temp = Math.Abs(DadNlnk(linkAdd.idEvol + 1).Qrestr - QLink(linkAdd.idEvol))
+                    DadNlnk(NumLnkArqDados(linkAdd.idEvol + 1)).FORest = 1
+                    temp = Math.Abs(DadNlnk(NumLnkArqDados(linkAdd.idEvol + 1)).Qrestr - QLink(linkAdd.idEvol))
                     If temp > Erro Then
                         total = total + temp * PesoBalRest
                     End If
@@ -508,11 +508,11 @@ Public Class Aloca_MdRotinasEvol
             For Each linkSub As t_DadNlnk In Node.ArrayLinkSub
                 Node.FO2 += -QLink(linkSub.idEvol)
                 If linkSub.Qrestr > 0 _
-                AndAlso DadNlnk(linkSub.idEvol + 1).FORest = 0 _
+                AndAlso DadNlnk(NumLnkArqDados(linkSub.idEvol + 1)).FORest = 0 _
                 AndAlso PesoBalRest > 0 _
                 AndAlso QLink(linkSub.idEvol) < linkSub.Qrestr Then
-                    DadNlnk(linkSub.idEvol + 1).FORest = 1
-                    temp = Math.Abs(DadNlnk(linkSub.idEvol + 1).Qrestr - QLink(linkSub.idEvol))
+                    DadNlnk(NumLnkArqDados(linkSub.idEvol + 1)).FORest = 1
+                    temp = Math.Abs(DadNlnk(NumLnkArqDados(linkSub.idEvol + 1)).Qrestr - QLink(linkSub.idEvol))
                     If temp > Erro Then
                         total = total + temp * PesoBalRest
                     End If

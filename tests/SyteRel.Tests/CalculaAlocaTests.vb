@@ -177,6 +177,22 @@ Public Class CalculaAlocaEvolTests
             "ABS(TransfPara - (Demanda - Deficit) * Lanc / Demanda)) FROM Aloca_ResulDem JOIN Tk_Dem_FEA ON NumPonto = Aloca_ResulDem.Dem")), 0, 0.01)
     End Sub
 
+    ' R1 (Qreg 190) -> N2, which feeds D3 and D4 (100 each) by links 3 and 4 (no link 2 any more);
+    ' link 4 should carry 100. Short of 10, each m3/s its restriction lacks costs 1, so D4 lacks 2.5.
+    <Fact>
+    Public Sub Calcular_RestricaoDoLinkDepoisDeUmLinkApagado()
+        BancoDeTeste.Executa(WorkBco,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 190)",
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem) VALUES (1, 'D3', 3, 3, 100), (2, 'D4', 4, 3, 100)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qrestr) VALUES (1, 'L1', 1, 2, 0), (3, 'L3', 2, 3, 0), (4, 'L4', 2, 4, 100)")
+        Tk_G.FlagUsaOFK = False
+        Tk_G.DE_MaxGen = 2000
+        Calcular()
+
+        Assert.Equal(2.5, CDbl(BancoDeTeste.Valor(WorkBco, "SELECT Deficit FROM Aloca_ResulDem WHERE Dem = 4")), 1)
+    End Sub
+
     <Fact>
     Public Sub Calcular_ReservatorioComDoisLinksDeSaidaAvisaENaoCalcula()
         BancoDeTeste.Executa(WorkBco,
