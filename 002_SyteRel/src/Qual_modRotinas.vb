@@ -1180,23 +1180,17 @@ Module Qual_modRotinas
         Do
             'Início do loop
             N1 = FIBO(IMax - Hz - 2) / FIBO(IMax - Hz) * NAlt
-            ' NES probes above the lower bound and NID below the upper bound. Each probe gives the
-            ' Manning discharge minus Q, clipped at 0: A / n * (A / P)^(2/3) * S^0.5. The wetted
+            ' NES probes above the lower bound and NID below the upper bound. Each probe gives how
+            ' far the Manning discharge is from Q: A / n * (A / P)^(2/3) * S^0.5. The wetted
             ' perimeter uses sqrt(1 + T^2) per side.
             NES = Fibonaccirov + N1
             NID = Alt - N1
             TRap = Base * NES + T1 * NES ^ 2 / 2 + T2 * NES ^ 2 / 2
             WP = Base + NES * (1 + T1 ^ 2) ^ 0.5 + NES * (1 + T2 ^ 2) ^ 0.5
-            QEst = TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q
-            If QEst < 0 Then
-                QEst = 0
-            End If
+            QEst = Abs(TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q)
             TRap = Base * NID + T1 * NID ^ 2 / 2 + T2 * NID ^ 2 / 2
             WP = Base + NID * (1 + T1 ^ 2) ^ 0.5 + NID * (1 + T2 ^ 2) ^ 0.5
-            Lim = TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q
-            If Lim < 0 Then
-                Lim = 0
-            End If
+            Lim = Abs(TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q)
             'Cálculo da diferença de vazões:
             Razao1 = QEst - Lim
 

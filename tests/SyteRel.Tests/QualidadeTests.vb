@@ -105,6 +105,17 @@ Public Class QualidadeTests
         Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Qual_ResulLnk"))
     End Sub
 
+    ' 24 m3/s in L1 (base 10 m, sides 2 and 2, n 0.03, slope 0.001): Manning's normal depth is 1.544 m.
+    <Fact>
+    Public Sub Calcular_VelocidadeAutomaticaPelaAlturaNormal()
+        Tk_G.Qual_CalcColi = True
+        Tk_G.Qual_CalcVeloc = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Link_FEA SET Qual_Decliv = 0.001, Qual_T1 = 2, Qual_T2 = 2", "UPDATE Tk_Res_FEA SET Qreg = 24")
+        Calcular()
+
+        Assert.Equal(1.544, Lnk("H", 1), 3)
+    End Sub
+
     ' OD and DBO from R1 (5 and 10 mg/l), which aerates half its deficit: L1 starts there and
     ' follows Streeter-Phelps over its day (K2 0.5; Kd 0.49, taken off 0.5 as it equals K2; Ks 0.5).
     <Fact>
