@@ -1221,8 +1221,8 @@ Module Qual_modRotinas
         I1 = 1
         DarCerto = False
         ' A candidate row I1 is accepted only after a full pass finds no unplaced link ending at
-        ' its start node. A conflict or an already placed candidate moves I1 to the next row. The
-        ' network must have no closed loop, or no row ever qualifies.
+        ' its start node. A conflict or an already placed candidate moves I1 to the next row, which
+        ' a new pass checks. The network must have no closed loop, or no row ever qualifies.
         While DarCerto = False
             DarCerto = True
             For i2 = 1 To NLink
@@ -1231,6 +1231,7 @@ Module Qual_modRotinas
                     I1 = I1 + 1
                 End If
                 If M1(I1, 4) = 1 Then
+                    DarCerto = False
                     I1 = I1 + 1
                 End If
             Next

@@ -105,6 +105,20 @@ Public Class QualidadeTests
         Assert.Equal(0L, BancoDeTeste.Valor(WorkBco, "SELECT COUNT(*) FROM Qual_ResulLnk"))
     End Sub
 
+    ' Links drawn as L1 (N2 -> D3), L2 (R1 -> N2), L3 (R5 -> N2), L4 (D3 -> N4), L5 (R6 -> N2): L4 starts
+    ' with what L1 brings, so L1 is simulated first.
+    <Fact>
+    Public Sub Calcular_SimulaOsLinksDeMontanteAntes()
+        Tk_G.Qual_CalcColi = True
+        BancoDeTeste.Executa(WorkBco, "DELETE FROM Tk_Link_FEA",
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (2, 'R5', 5, 2, 1), (3, 'R6', 6, 2, 1)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, ComprCalc, Qual_Base, Qual_Veloc) VALUES (1, 'L1', 2, 3, 1, 1, 1), " &
+                "(2, 'L2', 1, 2, 1, 1, 1), (3, 'L3', 5, 2, 1, 1, 1), (4, 'L4', 3, 4, 1, 1, 1), (5, 'L5', 6, 2, 1, 1, 1)")
+        Calcular()
+
+        Assert.Equal(Lnk("ConcColiFim", 1), Lnk("ConcColiIni", 4), 1)
+    End Sub
+
     ' 24 m3/s in L1 (base 10 m, sides 2 and 2, n 0.03, slope 0.001): Manning's normal depth is 1.544 m.
     <Fact>
     Public Sub Calcular_VelocidadeAutomaticaPelaAlturaNormal()
