@@ -791,7 +791,7 @@ Public Module BaseGis_MdRotinas
                         Grv = True
                     Else
                         UmLayer = Nothing
-                        ' Only QuemCria 1 asks again; the name of Lay would fail the same way forever.
+                        ' Only QuemCria 1 asks again.
                         ObsRep = (QuemCria = 1)
                     End If
                 Else

@@ -896,7 +896,7 @@ Module Qual_modRotinas
                             DefMont *= 1 - CoefAeracao(NoIni) / 100
                             ODMont = ODSatMont - DefMont
                             ' Writing the aerated value back to the node makes the saved point
-                            ' result and Deficit(1) at 833 use it.
+                            ' result use it.
                             PtoOD(NoIni) = ODMont
                             LnkOD(UIDLink, 1) = ODMont
                         End If
