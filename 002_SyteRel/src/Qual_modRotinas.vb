@@ -896,7 +896,7 @@ Module Qual_modRotinas
                             DefMont *= 1 - CoefAeracao(NoIni) / 100
                             ODMont = ODSatMont - DefMont
                             ' Writing the aerated value back to the node makes the saved point
-                            ' result and Deficit(1) at 833 use it.
+                            ' result use it.
                             PtoOD(NoIni) = ODMont
                             LnkOD(UIDLink, 1) = ODMont
                         End If
@@ -1180,23 +1180,17 @@ Module Qual_modRotinas
         Do
             'Início do loop
             N1 = FIBO(IMax - Hz - 2) / FIBO(IMax - Hz) * NAlt
-            ' NES probes above the lower bound and NID below the upper bound. Each probe gives the
-            ' Manning discharge minus Q, clipped at 0: A / n * (A / P)^(2/3) * S^0.5. The wetted
+            ' NES probes above the lower bound and NID below the upper bound. Each probe gives how
+            ' far the Manning discharge is from Q: A / n * (A / P)^(2/3) * S^0.5. The wetted
             ' perimeter uses sqrt(1 + T^2) per side.
             NES = Fibonaccirov + N1
             NID = Alt - N1
             TRap = Base * NES + T1 * NES ^ 2 / 2 + T2 * NES ^ 2 / 2
             WP = Base + NES * (1 + T1 ^ 2) ^ 0.5 + NES * (1 + T2 ^ 2) ^ 0.5
-            QEst = TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q
-            If QEst < 0 Then
-                QEst = 0
-            End If
+            QEst = Abs(TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q)
             TRap = Base * NID + T1 * NID ^ 2 / 2 + T2 * NID ^ 2 / 2
             WP = Base + NID * (1 + T1 ^ 2) ^ 0.5 + NID * (1 + T2 ^ 2) ^ 0.5
-            Lim = TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q
-            If Lim < 0 Then
-                Lim = 0
-            End If
+            Lim = Abs(TRap / nMan * (TRap / WP) ^ 0.6666666666666666 * Decliv ^ 0.5 - Q)
             'Cálculo da diferença de vazões:
             Razao1 = QEst - Lim
 
@@ -1227,8 +1221,8 @@ Module Qual_modRotinas
         I1 = 1
         DarCerto = False
         ' A candidate row I1 is accepted only after a full pass finds no unplaced link ending at
-        ' its start node. A conflict or an already placed candidate moves I1 to the next row. The
-        ' network must have no closed loop, or no row ever qualifies.
+        ' its start node. A conflict or an already placed candidate moves I1 to the next row, which
+        ' a new pass checks. The network must have no closed loop, or no row ever qualifies.
         While DarCerto = False
             DarCerto = True
             For i2 = 1 To NLink
@@ -1237,6 +1231,7 @@ Module Qual_modRotinas
                     I1 = I1 + 1
                 End If
                 If M1(I1, 4) = 1 Then
+                    DarCerto = False
                     I1 = I1 + 1
                 End If
             Next
