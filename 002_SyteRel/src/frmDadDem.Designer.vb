@@ -72,7 +72,6 @@ Partial Class frmDadDem
         '
         'botOk
         '
-        Me.botOk.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.botOk.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.botOk.Location = New System.Drawing.Point(429, 416)
         Me.botOk.Name = "botOk"

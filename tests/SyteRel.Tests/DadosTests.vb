@@ -108,6 +108,14 @@ Public Class DadosTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
     End Sub
 
+    ''' A return with no discharge point is refused and the dialog stays open to mend it.
+    <Fact>
+    Public Sub DadosDaDemanda_RetornoSemPontoMantemODialogo()
+        Assert.False(Dados(Of frmDadDem)(50, Sub(D) D.txtLanc.Text = "20"))
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
+
     ''' Dados Globais (BtnDadGlob): the elements Nomes chosen in the list Lista, then BotDados, whose
     ''' grid (Comum_FrDados) gets Edita (a user's typing) and Ok; a grid that stays open (a value
     ''' refused) is left by Cancel and gives False. The top window is answered first.
