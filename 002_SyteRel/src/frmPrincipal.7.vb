@@ -244,8 +244,8 @@ Partial Public Class frmPrincipal
         Dim ex As TGIS_Extent, OldCursor As Object = New Object
         Dim i As Integer
         ex = GIS.Extent
-        ' A dialog is shown for Save As or when the project has no file yet. Cancel clears
-        ' FileName so NomeBcoAcqua keeps its old value.
+        ' A dialog is shown for Save As or when the project has no file yet. Cancel returns
+        ' False and nothing is saved.
         If FlagSaveAs OrElse NomeBcoAcqua = "" Then
             With SaveDlg
                 .Filter = "Arquivos de Projeto (*.OutLSDB)|*.OutLSDB"
@@ -253,7 +253,7 @@ Partial Public Class frmPrincipal
                 .DefaultExt = "OutLSDB"
                 .CheckFileExists = False
                 If .ShowDialog() = DialogResult.Cancel Then
-                    SaveDlg.FileName = ""
+                    Exit Function
                 End If
             End With
             If SaveDlg.FileName <> "" Then

@@ -62,7 +62,7 @@ Public Class ArquivoTests
     End Sub
 
     ''' Salva como... asks for the file and names the window after it; then the toolbar's Salva
-    ''' writes the next change to the same file without asking.
+    ''' writes the next change to the same file without asking; a cancelled Salva como saves nothing.
     <Fact>
     Public Sub SalvaComo_GravaNoArquivoEScolhidoESalvaRepete()
         Dim Arq As String = Path.Combine(Pasta, "bacia.OutLSDB")
@@ -79,6 +79,10 @@ Public Class ArquivoTests
         Assert.Empty(Avisos)
         Assert.Equal("N1,N2", Nos(Arq))
         Assert.False(File.Exists(Path.Combine(Pasta, "outro.OutLSDB")))
+
+        NovoNo("N3")
+        Dialogos(Sub(D) D.Close(), AddressOf F.MenuAcquaSalvaComo.PerformClick)
+        Assert.Equal("N1,N2", Nos(Arq))
     End Sub
 
     ''' Encerra with nothing to save closes the window without asking.
