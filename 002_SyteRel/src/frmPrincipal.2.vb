@@ -80,6 +80,8 @@ Partial Public Class frmPrincipal
     ''' network layers leave both maps first, releasing the file; fncSalvaProjeto adds them again.
     ''' </summary>
     Friend Sub SalvaProjeto(ByVal GisV As TGIS_ViewerWnd, ByVal GisMini As TGIS_ViewerWnd)
+        ' A link still being traced is dropped first, as "Encerra traçado" drops it.
+        If TracandoLink Then CtxMenuCancela.PerformClick()
         GisV.SaveAll()
 
         Dim Campos() As Reflection.FieldInfo = GetType(t_Gerais).GetFields()

@@ -74,6 +74,7 @@ Public Class RedeTests
     End Sub
 
     ''' "Encerra traçado" (right-click menu) drops the link being traced; the next one starts anew.
+    ''' Salva drops a link being traced too.
     <Fact>
     Public Sub Link_EncerraTracadoAbandonaOLinkIniciado()
         Botao(F.botRes) : Clique(-50, 0)
@@ -85,6 +86,11 @@ Public Class RedeTests
 
         Botao(F.botLink) : Clique(50, 0) : Clique(-50, 0)
         Assert.Equal("2|1|1", Sql("SELECT NoIni||'|'||NoFim||'|'||COUNT(*) FROM Tk_Link_FEA"))
+
+        Clique(-50, 0)
+        NomeBcoAcqua = IO.Path.Combine(Pasta, "p.OutLSDB")
+        Botao(F.BtnSalvaProj)
+        Assert.Equal(1L, BancoDeTeste.Valor(NomeBcoAcqua, "SELECT COUNT(*) FROM Tk_Link_FEA"))
     End Sub
 
     <Fact>
