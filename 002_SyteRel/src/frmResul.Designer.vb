@@ -491,7 +491,6 @@ Partial Class frmResul
         'frmResul
         '
         Me.AcceptButton = Me.BtnOk
-        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.CancelButton = Me.BtnOk
         Me.ClientSize = New System.Drawing.Size(677, 410)
         Me.Controls.Add(Me.TabControl2)

@@ -58,5 +58,6 @@ Public Class ResultadosTests
         Assert.True(Dem.Rows(0).Visible)
         Assert.False(Dem.Rows(1).Visible)
         R.Close()
+        Assert.InRange(R.FpSpreadResulDem.Right, 0, R.TabPage3.Width)
     End Sub
 End Class
