@@ -35,8 +35,6 @@ Public Class Qual_frmDefGerais
     Private Sub Qual_frmDefGerais_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' Closing by Cancel, the title bar or with no edits leaves Tk_G untouched.
-            ' Mono raises FormClosing before the Ok button's Click, whose flag would outlast a refused Ok, so the DialogResult alone marks an Ok close.
-            ClicouBtnOk = (DialogResult = DialogResult.OK)
             If ClicouBtnOk And MudouValor Then
                 ' Reset before validating, so that if the close is cancelled below, closing again
                 ' without clicking Ok does not store anything.

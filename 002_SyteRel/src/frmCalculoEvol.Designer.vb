@@ -98,5 +98,5 @@ Partial Class frmCalculoEvol
     Public WithEvents lblProgresso As System.Windows.Forms.Label
     Public WithEvents lblConstraints As System.Windows.Forms.Label
     Public WithEvents LblCalc As System.Windows.Forms.Label
-    Friend WithEvents botParar As System.Windows.Forms.Button
+    Public WithEvents botParar As System.Windows.Forms.Button
 End Class
