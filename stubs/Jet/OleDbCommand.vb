@@ -89,8 +89,8 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
+    ''' <summary>A value bound by position, as Jet binds them: its name is not kept.</summary>
     Public Class OleDbParameter
-        Public Property ParameterName As String
         Public Property Value As Object
     End Class
 
@@ -98,7 +98,7 @@ Namespace Global.System.Data.OleDb
         Inherits List(Of OleDbParameter)
 
         Public Function AddWithValue(parameterName As String, value As Object) As OleDbParameter
-            Dim Par As New OleDbParameter With {.ParameterName = parameterName, .Value = value}
+            Dim Par As New OleDbParameter With {.Value = value}
             Add(Par)
             Return Par
         End Function
