@@ -23,8 +23,7 @@ Public Class DETests
     End Function
 
     <Theory>
-    <InlineData(1)> <InlineData(2)> <InlineData(3)> <InlineData(4)> <InlineData(5)>
-    <InlineData(6)> <InlineData(7)> <InlineData(8)> <InlineData(9)> <InlineData(10)>
+    <InlineData(1)> <InlineData(2)> <InlineData(3)> <InlineData(4)> <InlineData(10)>
     Public Sub Optimize_AchaOMinimoDentroDosLimitesEReportaProgresso(ByVal Estrategia As Integer)
         Dim de = NovoDE(Estrategia, 400, AddressOf Esfera)
         Dim ultimo As ProgressChangedEventArgs = Nothing

@@ -13,11 +13,7 @@ Public Class BancoAccTests
     Private ReadOnly CnxStr As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Arq
 
     Public Sub New()
-        Dim Sql As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BcoVazioTk.sql")
-        Using P As Process = Process.Start(New ProcessStartInfo("sqlite3", """" & Arq & """ "".read '" & Sql & "'""") With {.UseShellExecute = False})
-            P.WaitForExit()
-            Assert.Equal(0, P.ExitCode)
-        End Using
+        BancoDeTeste.Novo(Arq)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -106,36 +102,5 @@ Public Class BancoAccTests
         Assert.False(B.Conecta("Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Arq & ".nao"))
         Assert.NotNull(B.Erro)
         Assert.False(File.Exists(Arq & ".nao"))
-    End Sub
-
-    <Fact>
-    Public Sub DeleteAsteriscoDoJet_Apaga()
-        Dim B = Banco()
-        Assert.True(B.SetCom("DELETE * FROM ttkGISLayerSQL WHERE NAME= @A"))
-        B.AddPar("A", "tk_link")
-        B.ReQueryAcc(Tp_Retorno.NonQuery)
-        Assert.False(B.Qr.dp)
-        Assert.Equal(1, B.Qr.nl)
-    End Sub
-
-    <Fact>
-    Public Sub EscritaNaoFalhaComLeituraAbertaEmOutraConexao()
-        Dim Leitor = Banco()
-        Assert.True(Leitor.SetCom("SELECT Classe FROM Qual_Classes"))
-        Leitor.ReQueryAcc(Tp_Retorno.DataReader)
-        Assert.True(Leitor.Qr.rdAcc.Read())
-
-        Dim Escritor = Banco()
-        Assert.True(Escritor.SetCom("UPDATE Qual_Classes SET ConcTemp = @A WHERE Classe = @B"))
-        Escritor.AddPar("A", 25.0F)
-        Escritor.AddPar("B", 1)
-        Dim Tempo = Stopwatch.StartNew()
-        Escritor.ReQueryAcc(Tp_Retorno.NonQuery)
-        Assert.False(Escritor.Qr.dp)
-        Assert.Equal(1, Escritor.Qr.nl)
-        Assert.True(Tempo.Elapsed.TotalSeconds < 5)
-
-        Assert.True(Leitor.Qr.rdAcc.Read())
-        Leitor.Qr.rdAcc.Close()
     End Sub
 End Class

@@ -19,7 +19,7 @@ Public Class ArquivoTests
         ElseIf D.Text = "Confirme" Then
             D.DialogResult = Resposta
         Else
-            Avisos.Add(D.Text) : D.Close()
+            Anota(Avisos, D)
         End If
     End Sub
 

@@ -6,7 +6,8 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' A new project database from the program's template, in the temporary folder.
+''' A new project database from the program's template, in the temporary folder; the answering of
+''' the windows a routine opens.
 ''' </summary>
 Friend Module BancoDeTeste
     Friend Function Novo(Optional ByVal Arq As String = Nothing) As String
@@ -28,6 +29,28 @@ Friend Module BancoDeTeste
                 End Using
             Next
         End Using
+    End Sub
+
+    ''' Runs Acao while a timer hands every modal window that opens to Responde.
+    Friend Sub Dialogos(ByVal Responde As Action(Of Form), ByVal Acao As Action)
+        Dim T As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler T.Tick, Sub()
+                               For Each D As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X.Modal AndAlso X.Visible).ToList()
+                                   Responde(D)
+                               Next
+                           End Sub
+        T.Start()
+        Try
+            Acao()
+        Finally
+            T.Dispose()
+        End Try
+    End Sub
+
+    ''' Notes the caption of the window D in Avisos and closes it.
+    Friend Sub Anota(ByVal Avisos As List(Of String), ByVal D As Form)
+        Avisos.Add(D.Text)
+        D.Close()
     End Sub
 
     Friend Function Valor(ByVal Arq As String, ByVal Sql As String) As Object

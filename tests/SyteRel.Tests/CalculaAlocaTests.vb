@@ -54,15 +54,9 @@ Public Class CalculaAlocaTests
 
     ''' Runs the calculation, closing (and noting the caption of) every message box it shows.
     Private Function Calcula() As Boolean
-        Dim T As New Windows.Forms.Timer With {.Interval = 200}
-        AddHandler T.Tick, Sub()
-                               For Each F As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X.Modal).ToList()
-                                   Avisos.Add(F.Text) : F.Close()
-                               Next
-                           End Sub
-        T.Start()
-        Calcula = CalculaAloca(Nothing)
-        T.Dispose()
+        Dim R As Boolean
+        Dialogos(Sub(D) Anota(Avisos, D), Sub() R = CalculaAloca(Nothing))
+        Return R
     End Function
 
     ' One column of a results table by its key.

@@ -33,7 +33,7 @@ Public Class CamadasTests
         ElseIf D.Text = "Confirme" Then
             D.DialogResult = DialogResult.Yes
         Else
-            Avisos.Add(D.Text) : D.Close()
+            Anota(Avisos, D)
         End If
     End Sub
 

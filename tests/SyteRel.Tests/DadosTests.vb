@@ -39,7 +39,7 @@ Public Class DadosTests
                          Recusado = True
                          D.Controls.Find("botCancelar", True).OfType(Of Button)().First().PerformClick()
                      Else
-                         Avisos.Add(D.Text) : D.Close()
+                         Anota(Avisos, D)
                      End If
                  End Sub, Sub() Clique(X, 0, MouseButtons.Right))
         Assert.True(Feito)
@@ -149,7 +149,7 @@ Public Class DadosTests
                          Recusado = True
                          Grade.botCanc.PerformClick()
                      ElseIf Def Is Nothing Then
-                         Avisos.Add(D.Text) : D.Close()
+                         Anota(Avisos, D)
                      End If
                  End Sub, Sub() Botao(F.BtnDadGlob))
         Assert.Equal(3, Etapa)
@@ -198,7 +198,7 @@ Public Class DadosTests
                          Preenche(CType(D, frmDefGerais))
                          D.BeginInvoke(New Action(AddressOf CType(D, frmDefGerais).botOk.PerformClick))
                      ElseIf Not TypeOf D Is frmDefGerais Then
-                         Avisos.Add(D.Text) : D.Close()
+                         Anota(Avisos, D)
                      End If
                  End Sub, Sub() Botao(F.BtnDG))
         Assert.True(Feito)
@@ -243,7 +243,7 @@ Public Class DadosTests
                          End With
                          CType(D, frmClasses).botSair.PerformClick()
                      Else
-                         Avisos.Add(D.Text) : D.Close()
+                         Anota(Avisos, D)
                      End If
                  End Sub, Sub() Botao(F.BtnDG))
         Assert.Empty(Avisos)

@@ -71,7 +71,7 @@ Public Class FrmPrincipalEventosTests
                          Lista.SelectedItem = "lotes_a"
                          CType(D, frmViewLayer).BotOk.PerformClick()
                      Else
-                         Avisos.Add(D.Text) : D.Close()
+                         Anota(Avisos, D)
                      End If
                  End Sub, AddressOf F.MenuAreaLimLeBco.PerformClick)
 

@@ -41,22 +41,6 @@ Public MustInherit Class JanelaPrincipalTeste
         Directory.Delete(Pasta, True)
     End Sub
 
-    ''' Runs Acao while a timer hands every modal window that opens to Responde.
-    Protected Sub Dialogos(ByVal Responde As Action(Of Form), ByVal Acao As Action)
-        Dim T As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler T.Tick, Sub()
-                               For Each D As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X.Modal AndAlso X.Visible).ToList()
-                                   Responde(D)
-                               Next
-                           End Sub
-        T.Start()
-        Try
-            Acao()
-        Finally
-            T.Dispose()
-        End Try
-    End Sub
-
     ''' Answers Mono's file dialog D of Dlg with the file Nome (its name box and its Open/Save button).
     Protected Sub Arquivo(ByVal Dlg As FileDialog, ByVal Nome As String)
         Dim Campo = Function(Membro As String) GetType(FileDialog).GetField(Membro, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dlg)

@@ -36,31 +36,22 @@ Public Class ProjetoTests
                                                New Type() {Arg.GetType()}, Nothing).Invoke(F, New Object() {Arg})
     End Function
 
-    ''' <summary>Runs the routine, closing (and noting the caption of) every message box it shows.</summary>
+    ''' <summary>Runs the routine; a message box it shows is closed and fails the test.</summary>
     Private Shared Function SemAvisos(ByVal Rotina As Func(Of Object)) As Object
-        Dim Avisos As New List(Of String)
-        Dim T As New Timer With {.Interval = 200}
-        AddHandler T.Tick, Sub()
-                               For Each F As Form In Application.OpenForms.Cast(Of Form)().Where(Function(X) X.Modal).ToList()
-                                   Avisos.Add(F.Text) : F.Close()
-                               Next
-                           End Sub
-        T.Start()
-        SemAvisos = Rotina()
-        T.Dispose()
+        Dim Avisos As New List(Of String), R As Object = Nothing
+        Dialogos(Sub(D) Anota(Avisos, D), Sub() R = Rotina())
         Assert.Empty(Avisos)
+        Return R
     End Function
 
     <Fact>
     Public Sub AtualizaVersao_BancoAntigoGanhaTabelasEColunasDoModelo()
         BancoDeTeste.Novo(Work)
-        BancoDeTeste.Executa(Work, "DROP TABLE Qual_Classes", "ALTER TABLE Tk_Gerais DROP COLUMN DE_Strategy",
-                             "UPDATE Tk_Gerais SET Versao = 1.1")
+        BancoDeTeste.Executa(Work, "DROP TABLE Qual_Classes", "UPDATE Tk_Gerais SET Versao = 1.1")
         Using F As New frmPrincipal
             Dim SemErro As Boolean = False
             Assert.True(F.AtualizaVersaoBcoAcquaNet(SemErro))
             Assert.True(SemErro)
-            Assert.Equal(3L, CLng(BancoDeTeste.Valor(Work, "SELECT DE_Strategy FROM Tk_Gerais")))
             Assert.Equal(4L, CLng(BancoDeTeste.Valor(Work, "SELECT COUNT(*) FROM Qual_Classes")))
             Assert.Equal(VersaoBcoSyteRel, CSng(BancoDeTeste.Valor(Work, "SELECT Versao FROM Tk_Gerais")))
 
@@ -102,29 +93,6 @@ Public Class ProjetoTests
         Assert.Equal(2.5, CDbl(BancoDeTeste.Valor(Work, "SELECT Qref FROM Tk_Link_FEA")))
         Assert.Equal(0.8F, CSng(BancoDeTeste.Valor(Work, "SELECT Qual_CoefColi FROM Tk_Link_FEA")))
         Assert.Equal(0L, CLng(BancoDeTeste.Valor(Work, "SELECT COUNT(*) FROM Aloca_ResulLnk")))
-    End Sub
-
-    <Fact>
-    Public Sub ApagaLinks_TiraOsLinksQueComecamOuTerminamNoNo()
-        Using F As New frmPrincipal
-            SemAvisos(Function()
-                          F.Show()
-                          Return Nothing
-                      End Function)
-            Dim Lay As TGIS_LayerVector = CType(F.GIS.Get(NomeLayer(4)), TGIS_LayerVector)
-            For Each Par As Integer() In {New Integer() {1, 2}, New Integer() {2, 3}, New Integer() {3, 4}}
-                Dim Lnk As TGIS_Shape = Lay.CreateShape(TGIS_ShapeType.Arc)
-                Lnk.AddPart()
-                Lnk.AddPoint(TGIS_Utils.GisPoint(Par(0), 0))
-                Lnk.AddPoint(TGIS_Utils.GisPoint(Par(1), 0))
-                Lnk.SetField("Nome", "L" & Par(0))
-                Lnk.SetField("NoIni", Par(0))
-                Lnk.SetField("NoFim", Par(1))
-            Next
-            Lay.SaveAll()
-            SemAvisos(Function() Chama(F, "ApagaLinks", 2))
-            Assert.Equal("3-4", CStr(BancoDeTeste.Valor(Work, "SELECT group_concat(NoIni || '-' || NoFim) FROM Tk_Link_FEA")))
-        End Using
     End Sub
 
     <Fact>

@@ -31,7 +31,7 @@ Public Class RedeTests
 
     ''' Any window that opens is noted and closed.
     Private Sub Nota(ByVal D As Form)
-        Avisos.Add(D.Text) : D.Close()
+        Anota(Avisos, D)
     End Sub
 
     Private Function Sql(ByVal Texto As String) As Object

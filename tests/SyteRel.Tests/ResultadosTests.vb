@@ -38,7 +38,7 @@ Public Class ResultadosTests
         F.botSimulaQual.Pushed = True
         Calcular()
         Dialogos(Sub(D)
-                     Avisos.Add(D.Text) : D.Close()
+                     Anota(Avisos, D)
                  End Sub, AddressOf F.MenuAcquaResul.PerformClick)
 
         Assert.Equal({"Resumo Resultados"}, Avisos)
