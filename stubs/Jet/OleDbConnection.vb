@@ -48,7 +48,7 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>
         ''' Jet's Tables rowset (TABLE_NAME, TABLE_TYPE: every table of the file is a "TABLE") or Columns
-        ''' rowset (TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, COLUMN_HASDEFAULT, COLUMN_DEFAULT, DATA_TYPE
+        ''' rowset (TABLE_NAME, COLUMN_NAME, COLUMN_HASDEFAULT, COLUMN_DEFAULT, DATA_TYPE
         ''' as the OleDbType of the declared type, CHARACTER_MAXIMUM_LENGTH of a text), read from SQLite;
         ''' restrictions(2), when given, is the one table.
         ''' </summary>
@@ -59,7 +59,6 @@ Namespace Global.System.Data.OleDb
                 Rowset.Columns.Add("TABLE_TYPE", GetType(String))
             Else
                 Rowset.Columns.Add("COLUMN_NAME", GetType(String))
-                Rowset.Columns.Add("ORDINAL_POSITION", GetType(Long))
                 Rowset.Columns.Add("COLUMN_HASDEFAULT", GetType(Boolean))
                 Rowset.Columns.Add("COLUMN_DEFAULT", GetType(String))
                 Rowset.Columns.Add("DATA_TYPE", GetType(Integer))
@@ -105,7 +104,7 @@ Namespace Global.System.Data.OleDb
                                 Dim M As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(Tipo, "\((\d+)\)")
                                 Tam = If(M.Success, CLng(M.Groups(1).Value), 0L)
                             End If
-                            Rowset.Rows.Add(Tabela, Rd.GetString(1), Rd.GetInt64(0) + 1, Not Rd.IsDBNull(4),
+                            Rowset.Rows.Add(Tabela, Rd.GetString(1), Not Rd.IsDBNull(4),
                                             If(Rd.IsDBNull(4), Nothing, Rd.GetString(4)), CInt(TipoOleDb), Tam)
                         End While
                     End Using
