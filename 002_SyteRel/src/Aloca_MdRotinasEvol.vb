@@ -468,10 +468,19 @@ Public Class Aloca_MdRotinasEvol
         Cons = 0
 
         ' Resets FO and FO3 on every entry, including skipped ones. FO3 collects return flows
-        ' from other nodes during the pass, and every entry's FO is summed at the end.
+        ' from other nodes, and every entry's FO is summed at the end.
         For Each Node In MatrizProblema
             Node.FO = 0
             Node.FO3 = 0
+        Next
+
+        ' Return flow: a demand sends supply × Lanc / Dem to node PtoLanc. For example, supply
+        ' 8, Lanc 2 and Dem 10 give 1.6. All returns are in FO3 before any balance is checked,
+        ' so the order of NumPonto does not matter.
+        For Each Node In MatrizProblema
+            If Node.Node.Tipo = 3 AndAlso Node.Node.PtoLanc > 0 Then
+                MatrizProblema(Node.Node.PtoLanc).FO3 += QLink(Node.Node.idEvol) * (Node.Node.Lanc / Node.Node.Dem)
+            End If
         Next
 
         For idLnk = 0 To DadNlnk.GetUpperBound(0)
@@ -538,14 +547,6 @@ Public Class Aloca_MdRotinasEvol
                 If temp > Erro Then
                     Node.FO += temp * PesoBalNo
                     Cons = Cons + Node.FO
-                End If
-
-                If Node.Node.PtoLanc > 0 Then
-                    ' Return flow: a demand sends supply × Lanc / Dem to node PtoLanc. For
-                    ' example, supply 8, Lanc 2 and Dem 10 give 1.6. FO3 is read only when
-                    ' that node's own balance is computed, in NumPonto order, so it sees
-                    ' returns only from demands with a lower NumPonto.
-                    MatrizProblema(Node.Node.PtoLanc).FO3 += QLink(Node.Node.idEvol) * (Node.Node.Lanc / Node.Node.Dem)
                 End If
             ElseIf Node.Node.Tipo = 1 Then
                 ' Passage point: inflows, returns (FO3), Lanc and Qnat must equal outflows.

@@ -171,6 +171,27 @@ Public Class CalculaAlocaEvolTests
             "ABS(TransfPara - (Demanda - Deficit) * Lanc / Demanda)) FROM Aloca_ResulDem JOIN Tk_Dem_FEA ON NumPonto = Aloca_ResulDem.Dem")), 0, 0.01)
     End Sub
 
+    ' The same network drawn nodes first: N5 is point 3 and D4, which returns to it, point 6.
+    ' N5 sends on through L5 what it receives through L4 plus that return.
+    <Fact>
+    Public Sub Calcular_RetornoAUmPontoDeNumeroMenorFechaSeuBalanco()
+        BancoDeTeste.Executa(WorkBco,
+            "INSERT INTO Tk_Res_FEA (UID, Nome, NumPonto, Tipo, Qreg) VALUES (1, 'R1', 1, 2, 10)",
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N2', 2, 1), (2, 'N5', 3, 1), (3, 'N7', 4, 1)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, Lanc, PtoLanc) VALUES " &
+                "(1, 'D3', 5, 3, 6, 0, 0), (2, 'D4', 6, 3, 4, 1, 3), (3, 'D6', 7, 3, 5, 0, 0)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 0), (2, 'L2', 2, 5, 0), " &
+                "(3, 'L3', 5, 6, 0), (4, 'L4', 6, 3, 0), (5, 'L5', 3, 7, 2), (6, 'L6', 7, 4, 0)")
+        Tk_G.FlagUsaOFK = False
+        Tk_G.DE_MaxGen = 2000
+        Calcular()
+
+        Dim Vazao = Coluna("SELECT Lnk AS Chave, VazOtima AS Valor FROM Aloca_ResulLnk")
+        Dim Retorno = CDbl(BancoDeTeste.Valor(WorkBco, "SELECT TransfPara FROM Aloca_ResulDem WHERE Dem = 6"))
+        Assert.InRange(Retorno, 0.5, 1)
+        Assert.Equal(Vazao(4) + Retorno, Vazao(5), 2)
+    End Sub
+
     ' R1 (Qreg 190) -> N2, which feeds D3 and D4 (100 each) by links 3 and 4 (no link 2 any more);
     ' link 4 should carry 100. Short of 10, each m3/s its restriction lacks costs 1, so D4 lacks 2.5.
     <Fact>
