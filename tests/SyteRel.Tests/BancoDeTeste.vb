@@ -47,6 +47,12 @@ Friend Module BancoDeTeste
         End Try
     End Sub
 
+    ''' Types Texto into the InputBox D and clicks its button Botao.
+    Friend Sub Digita(ByVal D As Form, ByVal Texto As String, Optional ByVal Botao As String = "OK")
+        D.Controls.OfType(Of TextBox)().First().Text = Texto
+        D.Controls.OfType(Of Button)().First(Function(B) B.Text = Botao).PerformClick()
+    End Sub
+
     ''' Notes the caption of the window D in Avisos and closes it.
     Friend Sub Anota(ByVal Avisos As List(Of String), ByVal D As Form)
         Avisos.Add(D.Text)

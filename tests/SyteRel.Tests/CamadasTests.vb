@@ -19,8 +19,7 @@ Public Class CamadasTests
     ''' list gets Texto selected, a Yes/No question gets Yes; any other window is noted and closed.
     Private Sub Responde(ByVal Texto As String, ByVal D As Form)
         If TypeOf D Is PelsaVex.Uteis.InputBox Then
-            D.Controls.OfType(Of TextBox)().First().Text = Texto
-            D.Controls.OfType(Of Button)().First(Function(B) B.Text = "OK").PerformClick()
+            Digita(D, Texto)
         ElseIf TypeOf D Is frmViewLayer OrElse TypeOf D Is frmDelLayer Then
             ' Once, and clicked after this tick: a timer does not tick again inside its own tick,
             ' so a question the click asks would go unanswered.
@@ -46,8 +45,7 @@ Public Class CamadasTests
         Clique(-40, 0) : Clique(20, 0)
         Dialogos(Sub(D)
                      If TypeOf D Is PelsaVex.Uteis.InputBox Then
-                         D.Controls.OfType(Of TextBox)().First().Text = Nome
-                         D.Controls.OfType(Of Button)().First(Function(B) B.Text = Botao).PerformClick()
+                         Digita(D, Nome, Botao)
                      Else
                          Responde(Nome, D)
                      End If

@@ -15,11 +15,9 @@ Public Class FrmPrincipalEventosTests
     ''' Answers the name prompt of SalvaAreaLimite; any other window is noted and closed.
     Private Sub DaNome(ByVal Nome As String, ByVal D As Form)
         If TypeOf D Is PelsaVex.Uteis.InputBox Then
-            D.Controls.OfType(Of TextBox)().First().Text = Nome
-            D.Controls.OfType(Of Button)().First(Function(B) B.Text = "OK").PerformClick()
+            Digita(D, Nome)
         Else
-            Avisos.Add(D.Text)
-            D.Close()
+            Anota(Avisos, D)
         End If
     End Sub
 

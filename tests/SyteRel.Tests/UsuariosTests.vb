@@ -37,8 +37,7 @@ Public Class UsuariosTests
     ''' Names the group in the prompt; message boxes are noted as "title: text" and closed, other windows by title.
     Private Sub Responde(ByVal D As Form)
         If TypeOf D Is PelsaVex.Uteis.InputBox Then
-            D.Controls.OfType(Of TextBox)().First().Text = "Grupo Sul"
-            D.Controls.OfType(Of Button)().First(Function(B) B.Text = "OK").PerformClick()
+            Digita(D, "Grupo Sul")
             Return
         End If
         Dim Texto As FieldInfo = D.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
