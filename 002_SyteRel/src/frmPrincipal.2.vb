@@ -191,16 +191,17 @@ Partial Public Class frmPrincipal
                     Next
                     Call New OleDbCommand("CREATE TABLE [" & Nome & "] (" & Defs & ")", Cnx).ExecuteNonQuery()
                     Rd = New OleDbCommand("SELECT * FROM [" & Nome & "]", Modelo).ExecuteReader
+                    Dim Colunas As String = "", Marcas As String = ""
+                    For i As Integer = 0 To Rd.FieldCount - 1
+                        If i > 0 Then Colunas &= ", " : Marcas &= ", "
+                        Colunas &= "[" & Rd.GetName(i) & "]"
+                        Marcas &= "?"
+                    Next
                     While Rd.Read
-                        Dim Colunas As String = "", Marcas As String = ""
-                        Dim Ins As New OleDbCommand("", Cnx)
+                        Dim Ins As New OleDbCommand("INSERT INTO [" & Nome & "] (" & Colunas & ") VALUES (" & Marcas & ")", Cnx)
                         For i As Integer = 0 To Rd.FieldCount - 1
-                            If i > 0 Then Colunas &= ", " : Marcas &= ", "
-                            Colunas &= "[" & Rd.GetName(i) & "]"
-                            Marcas &= "?"
                             Ins.Parameters.AddWithValue("@" & i, Rd.GetValue(i))
                         Next
-                        Ins.CommandText = "INSERT INTO [" & Nome & "] (" & Colunas & ") VALUES (" & Marcas & ")"
                         Ins.ExecuteNonQuery()
                     End While
                     Rd.Close()

@@ -46,8 +46,10 @@ Namespace Global.System.Data.OleDb
                 Dim Valor As Object = Parameters(i).Value
                 ' Jet also reads a number passed as text in the user's format (Single.ToString under a
                 ' decimal comma) as that number.
-                Dim Texto As String = TryCast(Valor, String)
-                If Texto IsNot Nothing AndAlso Numero("'" & Texto & "'") <> "'" & Texto & "'" Then Valor = Numero("'" & Texto & "'")
+                If TypeOf Valor Is String Then
+                    Dim Lido As String = Numero("'" & CStr(Valor) & "'")
+                    If Lido <> "'" & CStr(Valor) & "'" Then Valor = Lido
+                End If
                 Cmd.Parameters.AddWithValue("@p" & i, Valor)
             Next
             Return Cmd
