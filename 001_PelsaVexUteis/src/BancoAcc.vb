@@ -172,6 +172,7 @@ Public Class BancoAcc
 
                 Case Tp_Retorno.DataSet
                     Dim ad As OleDbDataAdapter = New OleDbDataAdapter(Cmd)
+                    QueryRes.ds.Reset()
                     ad.Fill(QueryRes.ds)
 
             End Select

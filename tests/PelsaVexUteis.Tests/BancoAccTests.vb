@@ -69,6 +69,12 @@ Public Class BancoAccTests
         Dim T As DataTable = B.Qr.ds.Tables(0)
         Assert.Equal(2, T.Rows.Count)
         Assert.Equal(4.0F, CSng(T.Rows(0)("ConcOD")))
+
+        ' The next DataSet query holds only its own rows.
+        Assert.True(B.SetCom("SELECT Classe FROM Qual_Classes WHERE Classe = ?"))
+        B.AddPar("Classe", 1)
+        B.ReQueryAcc(Tp_Retorno.DataSet)
+        Assert.Equal(1, B.Qr.ds.Tables(0).Rows.Count)
     End Sub
 
     <Fact>
