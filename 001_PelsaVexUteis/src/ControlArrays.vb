@@ -79,6 +79,7 @@ Public Class ControlArrays
                     Dim Lbl As Label = CType(List.Item(0), Label)
                     List.Remove(Lbl)
                     Me.Fr.Controls.Remove(Lbl)
+                    Lbl.Dispose()
                 End While
             Catch ex As Exception
             End Try
@@ -168,6 +169,7 @@ Public Class ControlArrays
                     Dim Pic As PictureBox = CType(List.Item(0), PictureBox)
                     List.Remove(Pic)
                     Me.Fr.Controls.Remove(Pic)
+                    Pic.Dispose()
                 End While
             Catch ex As Exception
             End Try
