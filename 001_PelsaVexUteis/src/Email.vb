@@ -27,7 +27,7 @@ Public Class Email
                         ByVal FormatoHtml As Boolean, ByVal ServidorSMTP As String, ByVal PortaSMTP As Integer)
         Try
             ' Cria mensagem
-            Dim Email As New System.Net.Mail.MailMessage
+            Using Email As New System.Net.Mail.MailMessage
 
             'Corpo da mensagem
             Email.Body = Texto
@@ -46,8 +46,10 @@ Public Class Email
             'Usei ISO-8859-1 para me adequar ao formato do Exchange
             Email.BodyEncoding = System.Text.Encoding.GetEncoding("ISO-8859-1")
 
-            Dim SMTP As New SmtpClient(ServidorSMTP, PortaSMTP)
+            Using SMTP As New SmtpClient(ServidorSMTP, PortaSMTP)
             SMTP.Send(Email)
+            End Using
+            End Using
 
         Catch
             Throw
