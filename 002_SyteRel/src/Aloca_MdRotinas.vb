@@ -332,6 +332,8 @@ Module Aloca_MdRotinas
         Catch ex As Exception
             Arq_Dados.Cursor = Cursors.Default
             Arq_Dados.Close()
+            If rdrBco IsNot Nothing Then rdrBco.Close()
+            If CnxBco IsNot Nothing Then CnxBco.Close()
             MessageBox.Show("Erro na Rotina CalculaAloca." & _
                             Environment.NewLine & ex.Message, "Mensagem de Erro", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -730,6 +732,7 @@ Module Aloca_MdRotinas
             ArqLe.Close()
             Return True
         Catch ex As Exception
+            If ArqLe IsNot Nothing Then ArqLe.Close()
             MessageBox.Show("Erro na Rotina LeArqOut." & _
                             Environment.NewLine & ex.Message, "Mensagem de Erro", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -904,6 +907,8 @@ Module Aloca_MdRotinas
             '
             Return True
         Catch ex As Exception
+            If rdrBco IsNot Nothing Then rdrBco.Close()
+            If CnxBco IsNot Nothing Then CnxBco.Close()
             MessageBox.Show("Erro na Rotina MontaVarArqDados." & _
                             Environment.NewLine & ex.Message, "Mensagem de Erro", _
                             MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -833,6 +833,8 @@ Public Class Aloca_MdRotinasEvol
 
             Return True
         Catch ex As Exception
+            If DtReader IsNot Nothing Then DtReader.Close()
+            If Stb IsNot Nothing Then Stb.Close()
             MessageBox.Show("Erro na Rotina MontaVariaveis." & Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
