@@ -118,7 +118,7 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ''' <summary>
-        ''' Closes the file; a transaction left pending (the code never calls Rollback) is rolled back.
+        ''' Closes the file; a transaction left pending is rolled back.
         ''' </summary>
         Public Sub Close()
             If Interna IsNot Nothing Then Interna.Dispose()
@@ -149,6 +149,10 @@ Namespace Global.System.Data.OleDb
             Catch ex As SqliteException
                 Throw New OleDbException(ex)
             End Try
+        End Sub
+
+        Public Sub Rollback()
+            Interna.Rollback()
         End Sub
     End Class
 

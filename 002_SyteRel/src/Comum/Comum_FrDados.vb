@@ -460,6 +460,7 @@ Public Class Comum_FrDados
                 Dim Trans As OleDbTransaction
                 Trans = Cnx.BeginTransaction(IsolationLevel.ReadCommitted)
                 Comd.Transaction = Trans
+                Try
                 Select Case Dados
                     Case DadGlo.AlocaRes
                         ' Grid row i - 1 always corresponds to VarDados(i). VarDados is 1-based
@@ -698,6 +699,15 @@ Public Class Comum_FrDados
                         Next
                 End Select
                 Trans.Commit()
+                Catch
+                    Try
+                        Trans.Rollback()
+                    Finally
+                        Comd.Dispose()
+                        Cnx.Dispose()
+                    End Try
+                    Throw
+                End Try
                 Comd.Dispose()
                 Cnx.Close()
                 ' The project is flagged as needing a save, and ApagaResultados(0) is called only
@@ -761,9 +771,10 @@ Public Class Comum_FrDados
             Dim NoIn As Integer = Nothing
             Dim PtoLanc() As String = Nothing
             Dim Cmd As OleDbCommand
-            Dim Rd As OleDbDataReader
+            Dim Rd As OleDbDataReader = Nothing
             Dim Cnx As New OleDbConnection(CnxString)
             Cnx.Open()
+            Try
             Select Case Dados
                 Case DadGlo.AlocaRes
                     For j = 1 To TotDados
@@ -1084,7 +1095,10 @@ Public Class Comum_FrDados
                         Cmd.Dispose()
                     Next
             End Select
-            Cnx.Close()
+            Finally
+                If Rd IsNot Nothing AndAlso Not Rd.IsClosed Then Rd.Close()
+                Cnx.Close()
+            End Try
             ' This is set only after every row is filled. Spr_Change ignores events raised while
             ' Load writes cells, so loading alone never counts as an edit.
             Carregou = True
