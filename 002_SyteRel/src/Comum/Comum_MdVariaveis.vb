@@ -162,9 +162,9 @@ Module Comum_MdVariaveis
         End Get
         Set(ByVal Value As String)
             mWorkBco = Value
-            ' The {0} in the template is replaced in place, so once a value has been set, later
-            ' assignments find no placeholder and leave CnxString unchanged.
-            CnxString = String.Format(CnxString, mWorkBco)
+            ' The connection string is rebuilt from the template on every assignment, so each
+            ' new value replaces the previous database.
+            CnxString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data source={0}", mWorkBco)
         End Set
     End Property
 
