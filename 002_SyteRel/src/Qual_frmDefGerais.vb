@@ -18,9 +18,9 @@ Public Class Qual_frmDefGerais
     ''' anything here.
     ''' </summary>
     Private Sub botClasses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles botClasses.Click
-        With New frmClasses
-            .ShowDialog()
-        End With
+        Using frm As New frmClasses
+            frm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub botOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles botOk.Click
