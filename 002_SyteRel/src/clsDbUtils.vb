@@ -26,28 +26,31 @@ Public Class clsDbUtils
                 ' Loads the table's primary key along with its columns, which the command builder
                 ' uses when it generates the update commands.
                 cmd.MissingSchemaAction = MissingSchemaAction.AddWithKey
-                Dim fs As New FileStream("C:\winnt\Gone Fishing.BMP", FileMode.OpenOrCreate, FileAccess.Read)
+                Dim fs As New FileStream(ShapeFile, FileMode.OpenOrCreate, FileAccess.Read)
 
                 ' read stream into Byte array
-                Dim imgBA(fs.Length) As Byte
+                Dim imgBA(fs.Length - 1) As Byte
                 fs.Read(imgBA, 0, fs.Length)
                 fs.Close()
 
                 ' Enter data in DataBase ....
                 cn.Open()
-                cmd.Fill(Ds, "MyImages")
-                Dim dRow As DataRow = Ds.Tables("MyImages").NewRow()
-                dRow("Description") = "This would be description text"
-                dRow("imgField") = imgBA
-                Ds.Tables("MyImages").Rows.Add(dRow)
-                cmd.Update(Ds, "MyImages")
+                Try
+                    cmd.Fill(Ds, "MyImages")
+                    Dim dRow As DataRow = Ds.Tables("MyImages").NewRow()
+                    dRow("Description") = "This would be description text"
+                    dRow("imgField") = imgBA
+                    Ds.Tables("MyImages").Rows.Add(dRow)
+                    cmd.Update(Ds, "MyImages")
+                Finally
+                    cn.Close()
+                End Try
 
                 fs = Nothing
                 temp = Nothing
                 Ds = Nothing
                 cmd = Nothing
                 cn.Close()
-                cn = Nothing
 
                 'Copy FROM database TO file  ............
                 cmd = New OleDbDataAdapter("Select * From MyImages", cn)
@@ -63,7 +66,7 @@ Public Class clsDbUtils
 
                 ' Copy stream into file
                 Dim fSize As Long = imgBA.Length
-                fs = New FileStream("C:\winnt\Gone Fishing2.BMP", FileMode.OpenOrCreate, FileAccess.Write)
+                fs = New FileStream("C:\winnt\Gone Fishing2.BMP", FileMode.Create, FileAccess.Write)
                 fs.Write(imgBA, 0, fSize)
                 fs.Close()
 
