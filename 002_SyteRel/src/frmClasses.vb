@@ -40,7 +40,9 @@ Public Class frmClasses
                For intI = 1 To 11
                   ' Row is field minus one, column is Classe: Classe 2's ConcFosf (field 2) lands
                   ' at row 1, column 2.
-                  Me.sprClasses.Sheets(0).Cells(intI - 1, CInt(.GetValue(0))).Value = .GetValue(intI)
+                  If Not .IsDBNull(intI) Then
+                     Me.sprClasses.Sheets(0).Cells(intI - 1, CInt(.GetValue(0))).Value = .GetValue(intI)
+                  End If
                Next
 
             Loop
@@ -69,6 +71,8 @@ Public Class frmClasses
          End With
 
       Catch ex As Exception
+         If OleDbDataReader01 IsNot Nothing Then OleDbDataReader01.Close()
+         If OleDbConn01 IsNot Nothing Then OleDbConn01.Close()
          ' Any failure, connection included, shows this and closes the window.
          MessageBox.Show("Erro na Rotina Qual_frmClasses_Load." & System.Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
          Me.Close()
