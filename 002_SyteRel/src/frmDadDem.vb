@@ -243,8 +243,9 @@ Public Class frmDadDem
                     Comum.Comum_MdVariaveis.flagPrecisaSalvar = True
 
                 End If
+            End If
 
-                ' The sheet cells are checked for demands even when nothing else changed, because
+                ' The sheet cells are checked for both point types even when nothing else changed, because
                 ' the UPDATE sends every row as a parameter.
                 With sprLanc.Sheets(0)
                     For i As Integer = 0 To .RowCount - 1
@@ -266,7 +267,6 @@ Public Class frmDadDem
                         End If
                     Next i
                 End With
-            End If
 
             ' The shape and the database are written only when something changed. Otherwise OK
             ' just closes with DialogResult OK.
@@ -300,6 +300,7 @@ Public Class frmDadDem
                 ' succeeds.
                 Dim myTrans As OleDb.OleDbTransaction = Cnx.BeginTransaction(IsolationLevel.ReadCommitted)
                 Cmd.Transaction = myTrans
+                Try
 
                 Cmd.CommandText = "UPDATE " & QualTab & " SET " & _
                 "Qual_ConcColi = @A, " & _
@@ -344,8 +345,13 @@ Public Class frmDadDem
                 End With
                 Cmd.ExecuteNonQuery()
                 myTrans.Commit()
-                Cmd.Dispose()
-                Cnx.Close()
+                Catch
+                    myTrans.Rollback()
+                    Throw
+                Finally
+                    Cmd.Dispose()
+                    Cnx.Close()
+                End Try
 
                 Comum.Comum_MdVariaveis.flagPrecisaSalvar = True
 
@@ -431,10 +437,10 @@ Public Class frmDadDem
         ' count the loaded values as user edits.
         EstaCarregando = True
         MudouValor = False
+        Dim Cnx As OleDb.OleDbConnection = Nothing
+        Dim Rst As OleDb.OleDbDataReader = Nothing
         Try
             Dim Cmd As OleDb.OleDbCommand
-            Dim Cnx As OleDb.OleDbConnection
-            Dim Rst As OleDb.OleDbDataReader
             Dim ptoLanc As Integer
             Cnx = New OleDb.OleDbConnection(CnxString)
             Cnx.Open()
@@ -496,13 +502,13 @@ Public Class frmDadDem
                     pDem = .GetDouble(.GetOrdinal("Dem"))
                     pDemPrior = .GetInt16(.GetOrdinal("DemPrior"))
                     If .GetDouble(.GetOrdinal("Dem")) > 0 Then
-                        ' After loading, pLanc holds the percent, while OK replaces it with a flow
-                        ' in m³/s.
-                        pLanc = (.GetFloat(.GetOrdinal("Lanc")) / .GetDouble(.GetOrdinal("Dem"))) * 100
+                        ' After loading, pLanc holds the flow in m³/s, the same unit that OK
+                        ' stores.
+                        pLanc = .GetFloat(.GetOrdinal("Lanc"))
                     Else
                         pLanc = 0
                     End If
-                    pPtoLanc = ptoLanc.ToString
+                    pPtoLanc = ""
 
                 End If
             End With
@@ -518,7 +524,10 @@ Public Class frmDadDem
                     With Rst
                         ' Setting Text on a DropDownList selects the item with that name, if it is
                         ' present.
-                        If .Read Then cboPtoLanc.Text = .GetString(.GetOrdinal("Nome"))
+                        If .Read Then
+                            cboPtoLanc.Text = .GetString(.GetOrdinal("Nome"))
+                            pPtoLanc = .GetString(.GetOrdinal("Nome"))
+                        End If
                     End With
                     Rst.Close()
                     Cmd.Dispose()
@@ -573,6 +582,8 @@ Public Class frmDadDem
             ' flag still set.
             EstaCarregando = False
         Catch ex As Exception
+            If Rst IsNot Nothing AndAlso Not Rst.IsClosed Then Rst.Close()
+            If Cnx IsNot Nothing Then Cnx.Close()
             MessageBox.Show("Erro na Rotina Qual_frmDadDem_Load." & Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()
         End Try
