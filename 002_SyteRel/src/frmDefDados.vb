@@ -131,6 +131,7 @@ Public Class frmDefDados
         Dim frDist As Comum.Comum_FrDados
         frDist = New Comum.Comum_FrDados
         frDist.ShowDialog()
+        frDist.Dispose()
 
     End Sub
 
@@ -144,14 +145,14 @@ Public Class frmDefDados
         Dim ErroMsg = "Erro na Rotina Qual_frmDefDados_Load." & System.Environment.NewLine
 
         Dim Cmd As OleDb.OleDbCommand = Nothing
+        Dim cnx As OleDb.OleDbConnection = Nothing
+        Dim rd As OleDb.OleDbDataReader = Nothing
 
         Try
 
-            Dim cnx As OleDb.OleDbConnection
             cnx = New OleDb.OleDbConnection(Comum.Comum_MdVariaveis.CnxString)
             cnx.Open()
             Dim i As Integer
-            Dim rd As OleDb.OleDbDataReader
             Dim lst As ListBox = Nothing
 
             For i = 1 To 4
@@ -188,6 +189,8 @@ Public Class frmDefDados
             rbotLnk0.Checked = True
 
         Catch Ex As Exception
+            If rd IsNot Nothing Then rd.Close()
+            If cnx IsNot Nothing Then cnx.Close()
             MessageBox.Show(ErroMsg & Ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' Any failure while reading closes the window after the message.
             Me.Close()
@@ -292,6 +295,7 @@ Public Class frmDefDados
         Dim frDist As Comum.Comum_FrDados
         frDist = New Comum.Comum_FrDados
         frDist.ShowDialog()
+        frDist.Dispose()
 
     End Sub
 
@@ -304,14 +308,14 @@ Public Class frmDefDados
         Dim ErroMsg = "Erro na rotina Aloca_FrDefDados_Load." & System.Environment.NewLine
 
         Dim Cmd As OleDb.OleDbCommand = Nothing
+        Dim cnx As OleDb.OleDbConnection = Nothing
+        Dim rd As OleDb.OleDbDataReader = Nothing
 
         Try
 
-            Dim cnx As OleDb.OleDbConnection
             cnx = New OleDb.OleDbConnection(Comum.Comum_MdVariaveis.CnxString)
             cnx.Open()
             Dim i As Integer
-            Dim rd As OleDb.OleDbDataReader
             Dim lst As ListBox = Nothing
             For i = 1 To 4
                 Cmd = New OleDb.OleDbCommand("SELECT Nome FROM " & Comum.Comum_MdVariaveis.NomeTabela(i) & "_FEA", cnx)
@@ -338,6 +342,8 @@ Public Class frmDefDados
             Cmd.Dispose()
             cnx.Close()
         Catch Ex As Exception
+            If rd IsNot Nothing Then rd.Close()
+            If cnx IsNot Nothing Then cnx.Close()
             MessageBox.Show(ErroMsg & Ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()
         End Try
