@@ -14,6 +14,7 @@ Public Class frmDefGerais
     Private Sub botClasses_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles botClasses.Click
         Dim f As New frmClasses
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
 
@@ -113,8 +114,8 @@ Public Class frmDefGerais
 
 
     Private Sub Qual_frmDefGerais_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Suppresses the change flag in the grid, check box and speed handlers while the controls
-        ' are filled from Tk_G.
+        ' Suppresses the change flag in the grid, check box, speed, model and text handlers while
+        ' the controls are filled from Tk_G.
         EstaCarregando = True
         MudouValor = False
         ClicouBtnOk = False
@@ -195,10 +196,12 @@ Public Class frmDefGerais
         MudouValor = True
     End Sub
     Private Sub rd_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdOFK.CheckedChanged, rdNaoLinear.CheckedChanged
+        If EstaCarregando = True Then Exit Sub
         MudouValor = True
     End Sub
 
     Private Sub txtF_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtF.TextChanged, txtCR.TextChanged
+        If EstaCarregando = True Then Exit Sub
         MudouValor = True
     End Sub
 

@@ -60,6 +60,18 @@ Public Class DadosTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Qual_ResulPto"))
     End Sub
 
+    ''' A node's blank concentration is refused and the dialog stays open, with nothing written.
+    <Fact>
+    Public Sub DadosDoNo_ConcentracaoEmBrancoMantemODialogo()
+        Assert.False(Dados(Of frmDadDem)(0, Sub(D)
+                                                D.txtNomeNo.Text = "Ponte"
+                                                D.sprLanc.Sheets(0).Cells(2, 0).Value = Nothing
+                                            End Sub))
+        Assert.Equal({"Aviso"}, Avisos)
+        Assert.Equal("No_1", Sql("SELECT Nome FROM Tk_No_FEA"))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Aloca_ResulDem"))
+    End Sub
+
     <Fact>
     Public Sub DadosDoReservatorio_OkGravaEApagaResultados()
         Dados(Of frmDadRes)(-50, Sub(D)
@@ -228,6 +240,17 @@ Public Class DadosTests
         Assert.True(Tk_G.Qual_CalcColi)
         Assert.True(flagPrecisaSalvar)
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Qual_ResulLnk"))
+    End Sub
+
+    ''' Ok with nothing changed keeps the settings and the results.
+    <Fact>
+    Public Sub DefinicoesGerais_OkSemMudarNadaMantemOsResultados()
+        flagPrecisaSalvar = False
+        DefinicoesGerais(Sub(D)
+                         End Sub)
+        Assert.Empty(Avisos)
+        Assert.False(flagPrecisaSalvar)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Qual_ResulPto"))
     End Sub
 
     <Fact>
