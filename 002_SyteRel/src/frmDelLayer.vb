@@ -46,7 +46,7 @@ Public Class frmDelLayer
                 ' only.
                 If TabelaLayer.NomeLayer = "" Then
                     DirectCast(frmPrincipal.GIS, TGIS_Viewer).Delete(Me.ListLayer.Items(I).ToString())
-                    Return
+                    Continue For
                 End If
                 ' Removing a layer whose table starts with Ar_Lmt clears the stored area name.
                 If TabelaLayer.NomeTabela.StartsWith("Ar_Lmt") Then
@@ -106,6 +106,8 @@ Public Class frmDelLayer
             ConBcoLocal.Close()
         Catch ex As Exception
             MessageBox.Show("Erro na Rotina BotApaga_Click." & Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If ConBcoLocal IsNot Nothing Then ConBcoLocal.Dispose()
         End Try
     End Sub
 
