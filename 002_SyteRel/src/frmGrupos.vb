@@ -91,7 +91,7 @@ Public Class frmGrupos
         Dim L As TGIS_LayerSqlAbstract
         Dim Rede As Double
         Dim Cmd As New OleDbCommand
-        Dim Cnx As OleDbConnection : Dim reader As OleDbDataReader
+        Dim Cnx As OleDbConnection = Nothing : Dim reader As OleDbDataReader = Nothing
         Dim vStr As String = ""
         Dim vStr1 As String
         Dim Shape As TGIS_Shape
@@ -209,7 +209,7 @@ Public Class frmGrupos
                             ' Demand is summed only from the column named DefUsu.NomeAtrib. The
                             ' value is then scaled by FatorConvDemGrupos and shown with four
                             ' decimals, so 0.01234 shows as "0.0123".
-                            If .GetName(i) = DefUsu.NomeAtrib Then Rede += CDbl(.GetValue(i))
+                            If .GetName(i) = DefUsu.NomeAtrib AndAlso Not .IsDBNull(i) Then Rede += CDbl(.GetValue(i))
                         Next
                         Linha += 1
                         ' PBar.Maximum is RowCount + 1, so one step per row never passes the
@@ -255,6 +255,8 @@ Public Class frmGrupos
             LblAguarde.Text = ""
             MessageBox.Show("Erro na Rotina BtnProcessa_Click." & Environment.NewLine & ex.Message, _
                 "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Cnx IsNot Nothing Then Cnx.Close()
         End Try
 
         ' This reset also runs after a caught error.
@@ -307,7 +309,7 @@ Public Class frmGrupos
     Private Sub CmbAtrib_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbAtrib1.SelectedIndexChanged, CmbAtrib2.SelectedIndexChanged, CmbAtrib3.SelectedIndexChanged
 
         Dim Cmd As OleDbCommand
-        Dim Cnx As OleDbConnection : Dim reader As OleDbDataReader
+        Dim Cnx As OleDbConnection = Nothing : Dim reader As OleDbDataReader
         Dim CmbNew As System.Windows.Forms.ComboBox = Nothing
         Dim CmbNew2 As System.Windows.Forms.ComboBox = Nothing
         Dim cmb As ComboBox
@@ -356,6 +358,8 @@ Public Class frmGrupos
         Catch ex As Exception
             MessageBox.Show("Erro na Rotina CmbAtrib_SelectedIndexChanged." & Environment.NewLine & ex.Message, _
                 "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Cnx IsNot Nothing Then Cnx.Close()
         End Try
 
         Me.Cursor = Cursors.Default
