@@ -49,8 +49,8 @@ Public Class frmInfo
             Item = 0
             With LstInfo
                 For n = 0 To flayer.Fields.Count - 1
-                    ' Listing stops at the first deleted field, so later fields are not shown.
-                    If flayer.FieldInfo(n).Deleted Then Exit For
+                    ' Deleted fields are skipped, so later fields are still shown.
+                    If flayer.FieldInfo(n).Deleted Then Continue For
                     NomeCam = flayer.FieldInfo(n).NewName
                     .Items.Add("")
                     .Items(Item).SubItems(0).Text = NomeCam
