@@ -41,9 +41,9 @@ Public Class frmLocaliza
         Dim ExcVazios As Integer
         Try
             Lay = CType(frmPrincipal.GIS.Get(CmbLay.Text), TGIS_LayerSqlAbstract)
-            ' Hash is cleared before this check. The check only looks for a shape inside the map's
+            ' Hash is cleared after this check, together with the element combo. The check only looks for a shape inside the map's
             ' current extent; with none, the method returns before the combos are reset.
-            Hash.Clear() : Elem = CType(Lay, TGIS_LayerVector).FindFirst(frmPrincipal.GIS.Extent)
+            Elem = CType(Lay, TGIS_LayerVector).FindFirst(frmPrincipal.GIS.Extent)
             If Elem Is Nothing Then _
                 MessageBox.Show("Não há elementos neste layer.", "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Warning) : Exit Sub
 
@@ -51,7 +51,7 @@ Public Class frmLocaliza
             Cursor = Cursors.WaitCursor : BtnLoca.Enabled = False
             PBar.Value = 0 : PBar.Minimum = 0
             PBar.Visible = True : PBar.Refresh() : LblAguarde.Visible = True : LblAguarde.Refresh()
-            CmbElem.Items.Clear() : CmbElem.Sorted = False : CmbElem.Text = "" : CmbElem.Enabled = False
+            Hash.Clear() : CmbElem.Items.Clear() : CmbElem.Sorted = False : CmbElem.Text = "" : CmbElem.Enabled = False
 
             LstInfo.Items.Clear() : LstInfo.Refresh()
 
@@ -63,6 +63,7 @@ Public Class frmLocaliza
                 CmdOle = New OleDb.OleDbCommand("SELECT COUNT(*) FROM " & Lay.Table & "_FEA", CnxOle)
                 DR = CmdOle.ExecuteReader()
             Catch
+                If CnxOle IsNot Nothing Then CnxOle.Dispose()
                 CnxOle = New OleDb.OleDbConnection(Lay.SQLParameter("ADO"))
                 CnxOle.Open()
                 CmdOle = New OleDb.OleDbCommand("SELECT COUNT(*) FROM " & Lay.Table & "_FEA", CnxOle)
@@ -119,6 +120,10 @@ Public Class frmLocaliza
             BtnLoca.Enabled = True : Cursor = Cursors.Default
 
         Catch ex As Exception
+            If DR IsNot Nothing Then DR.Close()
+            If CmdOle IsNot Nothing Then CmdOle.Dispose()
+            If CnxOle IsNot Nothing Then CnxOle.Close()
+            BtnLoca.Enabled = True
             Me.Cursor = System.Windows.Forms.Cursors.Default
             PBar.Visible = False : LblAguarde.Visible = False
             MessageBox.Show("Erro na Rotina CmbAtrib_SelectedIndexChanged." & Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -143,10 +148,9 @@ Public Class frmLocaliza
 
             I = 0
             With LstInfo
-                ' Uid is reused here as the field index. The loop stops at the first deleted
-                ' field, so later fields are not listed.
+                ' Uid is reused here as the field index. Deleted fields are skipped.
                 For Uid = 0 To CType(Lay, TGIS_LayerVector).Fields.Count - 1
-                    If CType(Lay, TGIS_LayerVector).FieldInfo(Uid).Deleted = True Then Exit For
+                    If CType(Lay, TGIS_LayerVector).FieldInfo(Uid).Deleted = True Then Continue For
                     NomeCampo = CType(Lay, TGIS_LayerVector).FieldInfo(Uid).NewName
                     .Items.Add("")
                     .Items(I).SubItems(0).Text = NomeCampo
