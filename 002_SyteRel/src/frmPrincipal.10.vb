@@ -482,6 +482,7 @@ Partial Public Class frmPrincipal
                                 CnxBD.Open()
 
                                 SqlCmd = New OleDb.OleDbCommand
+                                Try
                                 SqlCmd.Connection = CnxBD
                                 trans = CnxBD.BeginTransaction(IsolationLevel.ReadCommitted)
                                 SqlCmd.Transaction = trans
@@ -495,8 +496,10 @@ Partial Public Class frmPrincipal
                                 SqlCmd.ExecuteNonQuery()
                                 trans.Commit()
 
+                                Finally
                                 SqlCmd.Dispose()
                                 CnxBD.Close()
+                                End Try
                             End If
 
                             layIni.Delete(.Uid)
@@ -529,7 +532,7 @@ Partial Public Class frmPrincipal
 
             ' Removes the half-drawn arc so a failed click does not leave a link without NoFim.
             If Me.TracandoLink Then
-                layIni.Delete(Me.ShpLnk.Uid)
+                Me.ShpLnk.Layer.Delete(Me.ShpLnk.Uid)
                 Me.TracandoLink = False
             End If
 
