@@ -271,6 +271,7 @@ Partial Public Class frmPrincipal
 					Next
 					v_Shape = v_Layer.FindNext()
 				Loop
+				If X_Min > X_Max Then Exit Sub
 
 				DeltaX = X_Max - X_Min
 				DeltaY = Y_Max - Y_Min

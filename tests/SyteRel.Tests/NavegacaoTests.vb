@@ -124,18 +124,20 @@ Public Class NavegacaoTests
     End Sub
 
     ''' Aumenta and Diminui widen or narrow the network layers' box by a quarter on each side;
-    ''' Ajusta fits a square around the links.
+    ''' Ajusta fits a square around the links, and with no link keeps the box.
     <Fact>
     Public Sub AreaDeTrabalho_AumentaDiminuiEAjustaARede()
+        For i As Integer = 1 To 4
+            CType(F.GIS.Get(NomeLayer(i)), TGIS_LayerVector).Extent = TGIS_Utils.GisExtent(0, 0, 100, 200)
+        Next
+        F.mnuAreaTrabalhoAjusta.PerformClick()
+        Assert.Equal("0 0 100 200", Caixa(F.GIS.Extent))
         Dim Lnk As TGIS_LayerVector = CType(F.GIS.Get(NomeLayer(4)), TGIS_LayerVector)
         Dim S As TGIS_Shape = Lnk.CreateShape(TGIS_ShapeType.Arc)
         S.AddPart()
         S.AddPoint(TGIS_Utils.GisPoint(-30, 0))
         S.AddPoint(TGIS_Utils.GisPoint(50, 40))
         Lnk.SaveAll()
-        For i As Integer = 1 To 4
-            CType(F.GIS.Get(NomeLayer(i)), TGIS_LayerVector).Extent = TGIS_Utils.GisExtent(0, 0, 100, 200)
-        Next
         F.mnuAreaTrabalhoAumenta.PerformClick()
         Assert.Equal("-25 -50 125 250", Caixa(F.GIS.Extent))
         F.mnuAreaTrabalhoDiminui.PerformClick()
