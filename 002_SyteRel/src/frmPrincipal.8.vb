@@ -186,9 +186,6 @@ Partial Public Class frmPrincipal
                 Call fncSalvaProjeto(False)
             End If
         End If
-        ' Cleared whatever the answer, so declining the save discards the unsaved changes.
-        flagPrecisaSalvar = False
-
         Try
             GIS.Lock()
 
@@ -210,6 +207,8 @@ Partial Public Class frmPrincipal
                 NomeBcoAcqua = Arquivo
             End If
 
+            ' Cleared whatever the answer, so declining the save discards the unsaved changes.
+            flagPrecisaSalvar = False
             ' The open project is closed before its work copy is overwritten.
             Call fncFechaAcqua()
 
@@ -298,6 +297,7 @@ Partial Public Class frmPrincipal
 
                 Call MenuAcquaResum_Click(New Object, e)
             Else
+                GIS.Unlock()
                 Exit Sub
             End If
         Else
@@ -322,6 +322,7 @@ Partial Public Class frmPrincipal
                 Eo = Nothing
                 GC.Collect()
 
+                GIS.Unlock()
                 Exit Sub
             End If
         End If

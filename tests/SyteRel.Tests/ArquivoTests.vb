@@ -85,6 +85,18 @@ Public Class ArquivoTests
         Assert.Equal("N1,N2", Nos(Arq))
     End Sub
 
+    ''' Abre with the save declined and the file dialog cancelled keeps the project, still to be saved.
+    <Fact>
+    Public Sub Abre_CanceladoMantemOProjetoPorSalvar()
+        NovoNo("N1")
+        Dialogos(Sub(D)
+                     If D.GetType().DeclaringType Is GetType(CommonDialog) Then D.Close() Else Responde(DialogResult.No, "", D)
+                 End Sub, AddressOf F.MenuAbreProj.PerformClick)
+        Assert.Empty(Avisos)
+        Assert.True(flagPrecisaSalvar)
+        Assert.Equal("N1", Nos(WorkBco))
+    End Sub
+
     ''' Encerra with nothing to save closes the window without asking.
     <Fact>
     Public Sub Encerra_FechaAJanela()
