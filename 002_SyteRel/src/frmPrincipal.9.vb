@@ -106,7 +106,7 @@ Partial Public Class frmPrincipal
             ' the total.
             FrGrupos.MontaFpSpreadGrupos(DefUsu.NumCampos, UIDs.Count)
             With FrGrupos.FpSpreadGrupos.Sheets(0)
-                Dim CnxBanco As New OleDb.OleDbConnection(Comum.CnxString)
+                Using CnxBanco As New OleDb.OleDbConnection(Comum.CnxString)
                 CnxBanco.Open()
                 Dim TotUsuario As Double = 0   'Total de consumo de usuários
                 For Resp = 0 To UIDs.Count - 1
@@ -118,10 +118,9 @@ Partial Public Class frmPrincipal
                         For C = 0 To RegistroLe.FieldCount - 1
                             'Grava dados da tabela na Planilha
                             .Cells(Resp, C).Value = RegistroLe.GetValue(C)
-                            If RegistroLe.GetName(C) = DefUsu.NomeAtrib Then
+                            If RegistroLe.GetName(C) = DefUsu.NomeAtrib AndAlso Not RegistroLe.IsDBNull(C) Then
                                 ' With Option Strict Off this is a late-bound conversion to
-                                ' Double. A null value in the demand column raises an exception,
-                                ' which ends in the Catch below.
+                                ' Double. A null value in the demand column adds nothing.
                                 TotUsuario += RegistroLe.GetValue(C)
                             End If
                         Next C
@@ -145,6 +144,7 @@ Partial Public Class frmPrincipal
                 ' "0.1235".
                 FrGrupos.LblAguarde.Text = "Elementos: " & .RowCount.ToString & ", Demanda total (m³/s): " & TotUsuario.ToString("0.0000")
                 FrGrupos.LblAguarde.Visible = True
+                End Using
             End With
             FrGrupos.Show()
             Cursor = Cursors.Default
@@ -219,7 +219,7 @@ Partial Public Class frmPrincipal
                     For Col = 0 To RegistroLe.FieldCount - 1
                         'Grava dados da tabela na Planilha
                         .Cells(Lin, Col).Value = RegistroLe.GetValue(Col)
-                        If RegistroLe.GetName(Col) = DefUsu.NomeAtrib Then
+                        If RegistroLe.GetName(Col) = DefUsu.NomeAtrib AndAlso Not RegistroLe.IsDBNull(Col) Then
                             TotUsuario += RegistroLe.GetValue(Col)
                         End If
                     Next Col
@@ -243,6 +243,9 @@ Partial Public Class frmPrincipal
         Catch ex As Exception
             Cursor = Cursors.Default
             MessageBox.Show("Erro na Rotina MenuUsuGrpLeBco_Click." & Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If Not (RegistroLe Is Nothing) Then RegistroLe.Close()
+            If Not (CnxBanco Is Nothing) Then CnxBanco.Close()
         End Try
     End Sub
 
@@ -300,17 +303,21 @@ Partial Public Class frmPrincipal
                 With e.Graphics
                     ' The left 33 pixels hold the icon strip, and the text starts at x 35 in
                     ' absolute coordinates rather than relative to the item bounds.
-                    .FillRectangle(New SolidBrush(System.Drawing.ColorTranslator.FromHtml("#316AC5")), e.Bounds.X + 33, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height - 2)
-                    .DrawString(CType(sender, MenuItem).Text, Me.Font, New SolidBrush(Color.White), 35, e.Bounds.Y + 3)
-                    .FillRectangle(New SolidBrush(System.Drawing.ColorTranslator.FromHtml("#DEEFFD")), e.Bounds.X, e.Bounds.Y, 33, e.Bounds.Height)
+                    Using BrFundo As New SolidBrush(System.Drawing.ColorTranslator.FromHtml("#316AC5")), BrTexto As New SolidBrush(Color.White), BrIcone As New SolidBrush(System.Drawing.ColorTranslator.FromHtml("#DEEFFD"))
+                        .FillRectangle(BrFundo, e.Bounds.X + 33, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height - 2)
+                        .DrawString(CType(sender, MenuItem).Text, Me.Font, BrTexto, 35, e.Bounds.Y + 3)
+                        .FillRectangle(BrIcone, e.Bounds.X, e.Bounds.Y, 33, e.Bounds.Height)
+                    End Using
                     .DrawRectangle(System.Drawing.Pens.DarkBlue, e.Bounds.X, e.Bounds.Y, e.Bounds.Width - 1, e.Bounds.Height - 2)
                     .DrawImage(Me.ImgListTbar.Images.Item(Img), e.Bounds.X + 1, e.Bounds.Y + 1)
                 End With
             Else
                 With e.Graphics
-                    .FillRectangle(New SolidBrush(CorOriginal), e.Bounds.X + 33, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
-                    .FillRectangle(New SolidBrush(System.Drawing.ColorTranslator.FromHtml("#F6F5ED")), e.Bounds.X, e.Bounds.Y, 33, e.Bounds.Height)
-                    .DrawString(CType(sender, MenuItem).Text, Me.Font, New SolidBrush(Color.Black), 35, e.Bounds.Y + 3)
+                    Using BrFundo As New SolidBrush(CorOriginal), BrIcone As New SolidBrush(System.Drawing.ColorTranslator.FromHtml("#F6F5ED")), BrTexto As New SolidBrush(Color.Black)
+                        .FillRectangle(BrFundo, e.Bounds.X + 33, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
+                        .FillRectangle(BrIcone, e.Bounds.X, e.Bounds.Y, 33, e.Bounds.Height)
+                        .DrawString(CType(sender, MenuItem).Text, Me.Font, BrTexto, 35, e.Bounds.Y + 3)
+                    End Using
                     .DrawImage(Me.ImgListTbar.Images.Item(Img), e.Bounds.X + 1, e.Bounds.Y + 1)
                 End With
             End If

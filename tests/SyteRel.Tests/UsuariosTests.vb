@@ -154,6 +154,29 @@ Public Class UsuariosTests
         Assert.Empty(Application.OpenForms.OfType(Of frmGrupos)())
     End Sub
 
+    ''' A well with no withdrawal recorded is listed and adds nothing, in a group of the area and in one by attributes.
+    <Fact>
+    Public Sub Grupos_UsuarioSemVazaoNaoSoma()
+        BancoDeTeste.Executa(WorkBco, "UPDATE pocos_FEA SET Vazao = NULL WHERE UID = 2")
+        DefineUsuarios()
+        DesenhaArea(50)
+        F.MenuUsuarios.PerformSelect()
+        Dialogos(AddressOf Responde, AddressOf F.MenuUsuGrpArea.PerformClick)
+        Assert.Equal("Elementos: 2, Demanda total (m³/s): 0.0015", Grupos().LblAguarde.Text)
+        Grupos().Close()
+
+        F.MenuUsuGrpAtrib.PerformClick()
+        Dim G As frmGrupos = Grupos()
+        Dialogos(AddressOf Responde, Sub()
+                                         G.CmbAtrib1.SelectedItem = "Nome"
+                                         G.CmbCrit1.SelectedIndex = 0 ' é igual a
+                                         G.CmbValor1a.SelectedItem = "P2"
+                                         G.BtnProcessa.PerformClick()
+                                     End Sub)
+        Assert.Empty(Avisos)
+        Assert.Equal("Elementos: 1, Demanda total (m³/s): 0.0000", G.LblAguarde.Text)
+    End Sub
+
     <Fact>
     Public Sub GrupoPorAtributos_ListaSomaEGrava()
         DefineUsuarios()
