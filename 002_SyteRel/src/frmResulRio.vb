@@ -14,6 +14,7 @@ Public Class frmResulRio
         ' NumParams counts the enabled parameters, with nitrogen adding four columns (nitrogen,
         ' ammonia, nitrite, nitrate). Example: coliforms and OD on, nitrogen off gives 2, then 3
         ' after temperature.
+        Dim CnxDB As OleDb.OleDbConnection = Nothing
         Try
             With Tk_G
                 If .Qual_CalcColi = True Then NumParams = NumParams + 1
@@ -56,7 +57,7 @@ Public Class frmResulRio
 
             End With
 
-            Dim CnxDB As New OleDb.OleDbConnection(CnxString)
+            CnxDB = New OleDb.OleDbConnection(CnxString)
             CnxDB.Open()
             Dim sSQL As String
 
@@ -279,6 +280,7 @@ Public Class frmResulRio
 
         Catch ex As Exception
             MessageBox.Show("Erro na Rotina frmResulRio.Sub New." & vbNewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If CnxDB IsNot Nothing Then CnxDB.Dispose()
         End Try
 
     End Sub
@@ -483,7 +485,7 @@ Public Class frmResulRio
                     .ShowInLegend = True
                     ' Reads every row, including ones hidden by the filter.
                     For k = 0 To FpSpreadResul.Sheets(0).RowCount - 1
-                        .Add(CDbl(FpSpreadResul.Sheets(0).Cells(k, 2).Text), CDbl(FpSpreadResul.Sheets(0).Cells(k, j).Text), .Color)
+                        If FpSpreadResul.Sheets(0).Cells(k, j).Text <> "" Then .Add(CDbl(FpSpreadResul.Sheets(0).Cells(k, 2).Text), CDbl(FpSpreadResul.Sheets(0).Cells(k, j).Text), .Color)
                     Next k
 
                 End With
