@@ -68,9 +68,12 @@ Public Class frmSomatoria
         Dim total As Double = 0
         GIS = frmPrincipal.GIS
         LayerShape = GIS.Get(NomeArea)
+        If LayerShape Is Nothing Then Exit Sub
         'Procuro a área que irá ser recortada
         ShapePoligono = LayerShape.GetShape(LayerShape.GetLastUid)
+        If ShapePoligono Is Nothing Then Exit Sub
         LayerShape = GIS.Get(Me.CmbLay.Text)
+        If LayerShape Is Nothing OrElse Me.CmbValor.Text = "" Then Exit Sub
         'Procuro os objetos que estão dentro dessa área
         Shape = LayerShape.FindFirst(ShapePoligono.Extent, "", ShapePoligono, "T*T******", True)
 
@@ -82,9 +85,10 @@ Public Class frmSomatoria
             ' returns.
             Shape = Shape.MakeEditable()
             With Shape
-                ' Parsing uses the current culture; text that is not a number throws, and nothing
-                ' here catches it.
-                temp = CType(.GetField(Me.CmbValor.Text).ToString, Double)
+                ' Parsing uses the current culture; an empty value or text that is not a number
+                ' counts as zero.
+                Dim valor As Object = .GetField(Me.CmbValor.Text)
+                If valor Is Nothing OrElse Not Double.TryParse(valor.ToString, temp) Then temp = 0
                 total += temp
                 Me.LstInfo.Items.Add(.GetField(Me.CmbId.Text).ToString)
                 Me.LstInfo.Items(Me.LstInfo.Items.Count - 1).SubItems.Add(temp.ToString())
@@ -102,8 +106,8 @@ Public Class frmSomatoria
 
     Private Sub botCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles botCopy.Click
         Clipboard.Clear()
-        ' SetText throws on empty text, so copying before processing fails.
-        Clipboard.SetText(lblValorSomatoria.Text)
+        ' SetText throws on empty text, so it is only called once a total is shown.
+        If lblValorSomatoria.Text <> "" Then Clipboard.SetText(lblValorSomatoria.Text)
     End Sub
 
     Private Sub CmbValor_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbValor.SelectedIndexChanged

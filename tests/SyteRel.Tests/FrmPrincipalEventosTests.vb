@@ -115,6 +115,10 @@ Public Class FrmPrincipalEventosTests
 
         F.mnuAreaLimSomatoria.PerformClick()
         Dim Soma As frmSomatoria = Application.OpenForms.OfType(Of frmSomatoria)().Single()
+        ' Ok and copy before anything is chosen do nothing.
+        Soma.BtnOk.PerformClick()
+        Soma.botCopy.PerformClick()
+        Assert.Equal("", Soma.lblValorSomatoria.Text)
         Soma.CmbLay.SelectedItem = NomeLayer(3)
         Soma.CmbId.SelectedItem = "Nome"
         Soma.CmbValor.SelectedItem = "Dem"
