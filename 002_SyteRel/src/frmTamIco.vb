@@ -4,12 +4,19 @@ Public Class frmTamIco
 
     Private G As Graphics
     Dim Ret As Rectangle
-    Dim Br As SolidBrush
+    Dim Br As New SolidBrush(Color.Black)
 
     Private Sub BaseGis_FrTamIco_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' The label choice is saved on any close, Cancel included, while the icon size is saved
         ' only by Ok.
         Tk_G.ComLabel = RBotCom.Checked
+    End Sub
+
+    Private Sub BaseGis_FrTamIco_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If G IsNot Nothing Then
+            G.Dispose()
+            G = Nothing
+        End If
     End Sub
 
     Private Sub BaseGis_FrTamIco_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
