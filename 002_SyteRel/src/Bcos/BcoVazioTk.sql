@@ -88,7 +88,7 @@ CREATE TABLE ttkGISLayerSQL (
 );
 CREATE UNIQUE INDEX ttkGISLayerSQL_IDX_NAME ON ttkGISLayerSQL (NAME);
 -- SHAPETYPE = TatukGIS TGIS_ShapeType ordinal (Point 2, Arc 4 - inferred); extents are rewritten
--- from the viewer on every open (BaseGis_MdRotinas.vb:38-44 via frmPrincipal.7.vb:378).
+-- from the viewer on every open (BaseGis_MdRotinas.vb:38-44 via frmPrincipal.MapaMouseUp.vb:378).
 INSERT INTO ttkGISLayerSQL VALUES ('Tk_No',   0, 0, 0, 0, 2);
 INSERT INTO ttkGISLayerSQL VALUES ('Tk_Res',  0, 0, 0, 0, 2);
 INSERT INTO ttkGISLayerSQL VALUES ('Tk_Dem',  0, 0, 0, 0, 2);
