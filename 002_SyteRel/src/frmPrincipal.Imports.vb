@@ -6,9 +6,7 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports TatukGIS.NDK
-Imports OTM.Dominiais
 Imports FarPoint.Win.Spread
-Imports PelsaVex.DE
 #End Region
 
 Partial Public Class frmPrincipal
