@@ -700,16 +700,12 @@ Public Class Comum_FrDados
                 End Select
                 Trans.Commit()
                 Catch
-                    Try
-                        Trans.Rollback()
-                    Finally
-                        Comd.Dispose()
-                        Cnx.Dispose()
-                    End Try
+                    Trans.Rollback()
                     Throw
+                Finally
+                    Comd.Dispose()
+                    Cnx.Close()
                 End Try
-                Comd.Dispose()
-                Cnx.Close()
                 ' The project is flagged as needing a save, and ApagaResultados(0) is called only
                 ' after a successful commit.
                 flagPrecisaSalvar = True
