@@ -50,7 +50,6 @@ Public Class clsDbUtils
                 temp = Nothing
                 Ds = Nothing
                 cmd = Nothing
-                cn.Close()
 
                 'Copy FROM database TO file  ............
                 cmd = New OleDbDataAdapter("Select * From MyImages", cn)
