@@ -204,7 +204,7 @@ Public Class Aloca_MdRotinasEvol
                 Cmd = New OleDbCommand("SELECT MAX(NumPonto) FROM " & QualTab(i), CnxTrab)
                 DtReader = Cmd.ExecuteReader
                 With DtReader
-                    If .Read Then
+                    If .Read AndAlso Not .IsDBNull(0) Then
                         If CInt(.Item(0)) > NumMaxPto Then NumMaxPto = .Item(0)
                     End If
                 End With

@@ -208,6 +208,21 @@ Public Class CalculaAlocaEvolTests
         Assert.Equal(2.5, CDbl(BancoDeTeste.Valor(WorkBco, "SELECT Deficit FROM Aloca_ResulDem WHERE Dem = 4")), 1)
     End Sub
 
+    ' N1 -> D2 (4 m3/s) -> N3 with no reservoir: link 1 brings 3 m3/s of its own to D2.
+    <Fact>
+    Public Sub Calcular_RedeSemReservatorio()
+        BancoDeTeste.Executa(WorkBco,
+            "INSERT INTO Tk_No_FEA (UID, Nome, NumPonto, Tipo) VALUES (1, 'N1', 1, 1), (2, 'N3', 3, 1)",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (1, 'D2', 2, 3, 4, 1)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, Qref) VALUES (1, 'L1', 1, 2, 3), (2, 'L2', 2, 3, 0)")
+        Tk_G.FlagUsaOFK = False
+        Tk_G.DE_MaxGen = 1000
+        Calcular()
+
+        Assert.Equal({"Resumo Resultados"}, Avisos)
+        Assert.Equal(1.0, CDbl(BancoDeTeste.Valor(WorkBco, "SELECT Deficit FROM Aloca_ResulDem WHERE Dem = 2")), 1)
+    End Sub
+
     <Fact>
     Public Sub Calcular_ReservatorioComDoisLinksDeSaidaAvisaENaoCalcula()
         BancoDeTeste.Executa(WorkBco,
