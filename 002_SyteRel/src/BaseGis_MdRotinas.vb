@@ -996,9 +996,9 @@ Public Module BaseGis_MdRotinas
 
         Catch ex As System.Exception
             If ex.Message.Substring(0, ex.Message.Length - 1) = "already exist" Then
-                MessageBox.Show("Erro na Rotina LeDoBanco." & Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Else
                 Tk_VW.Get(NomeLayer).Active = Ativa
+            Else
+                MessageBox.Show("Erro na Rotina LeDoBanco." & Environment.NewLine & ex.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End Try
 

@@ -118,9 +118,10 @@ Namespace TatukGIS.NDK
             RaiseEvent CamadasMudaram(Me, EventArgs.Empty)
         End Sub
 
-        ''' <summary>Opens the layer and draws it over the others; a name already present throws.</summary>
+        ''' <summary>Opens the layer and draws it over the others; a name already present throws with the message
+        ''' "already exists", the one LeDoBancoTTKLS looks for.</summary>
         Public Sub Add(layer As TGIS_LayerAbstract)
-            If [Get](layer.Name) IsNot Nothing Then Throw New InvalidOperationException("Layer " & layer.Name & " already exists.")
+            If [Get](layer.Name) IsNot Nothing Then Throw New InvalidOperationException("already exists")
             layer.Abre()
             layer.Visor = Me
             mItems.Lista.Add(layer)

@@ -206,20 +206,27 @@ Public Class UsuariosTests
         Avisos.Clear()
 
         F.MenuUsuarios.PerformSelect()
-        Dialogos(Sub(D)
-                     If TypeOf D Is frmViewLayer Then
-                         Dim V As frmViewLayer = CType(D, frmViewLayer)
-                         V.ListLayer.SelectedItem = "Grupo Sul"
-                         V.BotOk.PerformClick()
-                     Else
-                         Responde(D)
-                     End If
-                 End Sub, AddressOf F.MenuUsuGrpLeBco.PerformClick)
+        Dim Le As Action(Of Form) = Sub(D)
+                                        If TypeOf D Is frmViewLayer Then
+                                            Dim V As frmViewLayer = CType(D, frmViewLayer)
+                                            V.ListLayer.SelectedItem = "Grupo Sul"
+                                            V.BotOk.PerformClick()
+                                        Else
+                                            Responde(D)
+                                        End If
+                                    End Sub
+        Dialogos(Le, AddressOf F.MenuUsuGrpLeBco.PerformClick)
 
         Assert.Empty(Avisos)
         Assert.NotNull(F.GIS.Get("Grupo Sul"))
         G = Grupos()
         Assert.Equal("Elementos: 2, Demanda total (m³/s): 0.0035", G.LblAguarde.Text)
         Assert.Equal({"UID|Nome|Vazao", "1|P1|1.5", "2|P2|2"}, Grade(G))
+
+        ' Read again while its layer is on the map: the layer stays and no error is shown.
+        G.Close()
+        Dialogos(Le, AddressOf F.MenuUsuGrpLeBco.PerformClick)
+        Assert.Empty(Avisos)
+        Assert.Equal("Elementos: 2, Demanda total (m³/s): 0.0035", Grupos().LblAguarde.Text)
     End Sub
 End Class
