@@ -199,8 +199,8 @@ Partial Public Class frmPrincipal
                         End With
                     Loop
                     With ShpNo
-                        .SetField("Coord_X", .GetPoint(0, 1).X)
-                        .SetField("Coord_Y", .GetPoint(0, 1).Y)
+                        .SetField("Coord_X", .GetPoint(0, 0).X)
+                        .SetField("Coord_Y", .GetPoint(0, 0).Y)
                     End With
                     ' Link and node edits are saved together after both link queries have been
                     ' processed.

@@ -112,9 +112,8 @@ Namespace TatukGIS.NDK
             Return Partes.Sum(Function(p) p.Count)
         End Function
 
-        ''' <summary>A point of a part; a point shape gives its one point whatever the index.</summary>
+        ''' <summary>A point of a part by its index; a point shape holds its one point at index 0.</summary>
         Public Function GetPoint(part As Integer, index As Integer) As TGIS_Point
-            If mTipo = TGIS_ShapeType.Point Then index = 0
             Dim P = Partes(part)(index)
             Return New TGIS_Point(P.X, P.Y)
         End Function
