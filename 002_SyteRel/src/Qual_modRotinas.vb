@@ -53,7 +53,7 @@ Module Qual_modRotinas
         Dim LnkNitri(,), LnkNitro(,), LnkOD(,), LnkTDS(,), LnkTemp(,) As Single
         'Concentrações nos pontos:
         Dim PtoAlgas(), PtoAmonia(), PtoColi(), PtoDBO(), PtoFosf(), PtoNitra() As Single
-        Dim PtoNitri(), PtoNitro(), PtoOD(), PtoTDS(), PtoTemp(), PtoLanc() As Single
+        Dim PtoNitri(), PtoNitro(), PtoOD(), PtoTDS(), PtoTemp(), PtoLanc(), PtoODLanc() As Single
         Dim CoefAeracao(), VolumeRes() As Single
         Try
             With Tk_G
@@ -389,6 +389,8 @@ Module Qual_modRotinas
                 .Close()
             End With
             Limnol.Dispose()
+            ' The DO discharged at each point, kept apart from PtoOD, which takes the aerated mix below.
+            PtoODLanc = PtoOD.Clone
 
             ' Walks the links in the M2 order from Hierarquia. All values for link UIDLink are
             ' stored by UID, so later links can read them as upstream values.
@@ -664,6 +666,9 @@ Module Qual_modRotinas
                     If Not Tk_G.Qual_CalcDBO Then
                         LnkDBO(UIDLink, 1) = 0
                         LnkDBO(UIDLink, 2) = 0
+                        ' The DO block divides by these rates; with no BOD the terms they weigh are 0.
+                        K1(UIDLink) = CoefKd * 1.047 ^ (LnkTemp(UIDLink, 1) - 20)
+                        KrDBO(UIDLink) = K1(UIDLink) + CoefKs * 1.024 ^ (LnkTemp(UIDLink, 1) - 20)
                     Else
                         If EhRes(NoIni) Then
                             LnkDBO(UIDLink, 1) = PtoDBO(NoIni)
@@ -713,7 +718,7 @@ Module Qual_modRotinas
                         ' averages the light limitation over the depth.
                         Ro = Ia / Il * Exp(-I0 * Prof(UIDLink))
                         Ch = Ia / Il
-                        Lz = 2.718 * FatorF / (I0 * Prof(UIDLink) * (Exp(-Ro) - Exp(-Ch)))
+                        Lz = 2.718 * FatorF / (I0 * Prof(UIDLink)) * (Exp(-Ro) - Exp(-Ch))
                         ' Gz and Fz are the two Monod nutrient factors. Ksa multiplies both.
                         If PAlg / (Ksp + PAlg) > NAlg / (Ksn + NAlg) Then
                             Gz = PAlg / (Ksp + PAlg)
@@ -838,7 +843,7 @@ Module Qual_modRotinas
                             KNitrog(UIDLink) * LnkNitro(UIDLink, 1) / (KAmon(UIDLink) - KNitrog(UIDLink)) * _
                             (Exp(-KNitrog(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400)) - Exp(-KAmon(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400))) - _
                             KAmon(UIDLink) * LnkAmonia(UIDLink, 1) / (KNitri(UIDLink) - KAmon(UIDLink)) * _
-                            (Exp(-KAmon(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400)) - Exp(-KNitri(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400))) + _
+                            (Exp(-KAmon(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400)) - Exp(-KNitri(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400))) - _
                             KAmon(UIDLink) * KNitrog(UIDLink) * LnkNitro(UIDLink, 1) / (KAmon(UIDLink) - KNitrog(UIDLink)) * _
                             ((Exp(-KNitrog(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400)) - Exp(-KNitri(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400))) / (KNitri(UIDLink) - KNitrog(UIDLink)) - _
                              (Exp(-KAmon(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400)) - Exp(-KNitri(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400))) / (KNitri(UIDLink) - KAmon(UIDLink)))
@@ -886,7 +891,7 @@ Module Qual_modRotinas
                                     Soma2 += VazN(IdMONTA(I1)) + VazOD(IdMONTA(I1))
                                 End If
                             Next
-                            ODMont = (Soma2 * Soma1 + PtoLanc(NoIni) * PtoOD(NoIni)) / (Soma2 + PtoLanc(NoIni))
+                            ODMont = (Soma2 * Soma1 + PtoLanc(NoIni) * PtoODLanc(NoIni)) / (Soma2 + PtoLanc(NoIni))
                             DefMont = ODSatMont - ODMont
                             ' Supersaturated mixes are held at saturation by clipping the deficit
                             ' at 0.
@@ -928,6 +933,8 @@ Module Qual_modRotinas
                         ' DO is at least 1 mg/l.
                         If LnkOD(UIDLink, 1) >= 1 Then
                             SomaNitro = LnkNitro(UIDLink, 1) + LnkAmonia(UIDLink, 1)
+                        Else
+                            SomaNitro = 0
                         End If
                         ' Deficit(1) is taken from the (aerated) start DO against the link saturation at its start
                         ' temperature. Deficit(2) is the end deficit. In order, the terms are
@@ -952,6 +959,7 @@ Module Qual_modRotinas
                         ' carbonaceous demand.
                         If LnkOD(UIDLink, 2) <= 0 Then
                             LnkOD(UIDLink, 2) = 0
+                            XL = 0
                             ValBase = 0
                             ValInc = 0.01
                             Do

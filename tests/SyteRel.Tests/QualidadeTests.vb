@@ -147,4 +147,61 @@ Public Class QualidadeTests
         Assert.Equal(Sat - D1, Lnk("ConcODFim", 1), 3)
         Assert.Equal(10 * Math.Exp(-0.99), Lnk("ConcDBOFim", 1), 3)
     End Sub
+
+    ' DO alone, without BOD: L1 only takes up oxygen from the air over its day (K2 0.5).
+    <Fact>
+    Public Sub Calcular_ODSemDBOSoReaera()
+        Tk_G.Qual_CalcOD = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcOD = 5")
+        Calcular()
+
+        Dim Sat As Double = Lnk("ConcODOS", 1)
+        Assert.Equal(Sat - (Sat - 5) * Math.Exp(-0.5), Lnk("ConcODFim", 1), 3)
+    End Sub
+
+    ' N2 also feeds D5 (1 m3/s) by L4: both links leave N2 with the same mix of L1 and N2's discharge.
+    <Fact>
+    Public Sub Calcular_LinksQueSaemDoMesmoNoComecamComOMesmoOD()
+        Tk_G.Qual_CalcOD = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcOD = 8",
+            "INSERT INTO Tk_Dem_FEA (UID, Nome, NumPonto, Tipo, Dem, DemPrior) VALUES (2, 'D5', 5, 3, 1, 1)",
+            "INSERT INTO Tk_Link_FEA (UID, Nome, NoIni, NoFim, ComprCalc, Qual_Base, Qual_Veloc) VALUES (4, 'L4', 2, 5, 8.64, 10, 0.1)")
+        Calcular()
+
+        Assert.Equal(Lnk("ConcODIni", 2), Lnk("ConcODIni", 4), 3)
+    End Sub
+
+    ' Algae from R1 (10) grow over L1's day at Gmax 2 times the light factor averaged over the depth H
+    ' (Secchi depth 1 m, light twice the saturating light, f 0.5); no respiration or settling.
+    <Fact>
+    Public Sub Calcular_AlgasCrescemComALuzMediaNaProfundidade()
+        Tk_G.Qual_CalcAlgas = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcAlgas = 10",
+            "UPDATE Tk_Link_FEA SET Qual_Gmax = 2, Qual_Kra = 0, Qual_Va = 0, Qual_N = 1, Qual_P = 1, Qual_Ksn = 0, Qual_Ksp = 0, " &
+                "Qual_FatorF = 0.5, Qual_SD = 1, Qual_Ia = 400, Qual_Il = 200")
+        Calcular()
+
+        Dim H As Double = Lnk("H", 1)
+        Dim Luz As Double = 2.718 * 0.5 / (1.8 * H) * (Math.Exp(-2 * Math.Exp(-1.8 * H)) - Math.Exp(-2))
+        Assert.Equal(10 * Math.Exp(2 * Luz), Lnk("ConcAlgasFim", 1), 2)
+    End Sub
+
+    ' Organic nitrogen from R1 (10 mg/l) turns into ammonia, nitrite and nitrate along L1, and the four
+    ' forms still add up to 10. N2 discharges 100 m3/s with no oxygen, so L2 starts below 1 mg/l of DO,
+    ' where nitrogen takes up no oxygen: its DO follows the carbonaceous demand and reaeration only.
+    <Fact>
+    Public Sub Calcular_NitrogenioSeConservaESoConsomeODAcimaDe1mgl()
+        Tk_G.Qual_CalcNitro = True
+        Tk_G.Qual_CalcDBO = True
+        Tk_G.Qual_CalcOD = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcNitro = 10, Qual_ConcOD = 8, Qual_ConcDBO = 10",
+            "UPDATE Tk_No_FEA SET Lanc = 100 WHERE UID = 1")
+        Calcular()
+
+        Assert.Equal(10, Lnk("ConcNitroFim", 1) + Lnk("ConcAmoniaFim", 1) + Lnk("ConcNitriFim", 1) + Lnk("ConcNitraFim", 1), 3)
+        Dim Sat As Double = Lnk("ConcODOS", 2)
+        Assert.InRange(Lnk("ConcODIni", 2), 0, 1)
+        Dim D As Double = (Sat - Lnk("ConcODIni", 2)) * Math.Exp(-0.5) + 0.5 * Lnk("ConcDBOIni", 2) / (0.5 - 1) * (Math.Exp(-1) - Math.Exp(-0.5))
+        Assert.Equal(Sat - D, Lnk("ConcODFim", 2), 2)
+    End Sub
 End Class
