@@ -183,7 +183,7 @@ Public Class frmResul
                             If LinhaTab = 2 Then
                                 SqlQ = "SELECT Tk_Dem_FEA.Nome, Qual_ResulPto.ConcColi, Qual_ResulPto.ConcFosf, Qual_ResulPto.ConcDBO, Qual_ResulPto.ConcOD, Qual_ResulPto.ConcTDS, Qual_ResulPto.ConcAlgas, Qual_ResulPto.ConcNitro, Qual_ResulPto.ConcAmonia, Qual_ResulPto.ConcNitri, Qual_ResulPto.ConcNitra, Qual_ResulPto.ConcTemp FROM Tk_Dem_FEA INNER JOIN Qual_ResulPto ON Tk_Dem_FEA.NumPonto = Qual_ResulPto.NumPto ORDER BY Tk_Dem_FEA.Nome"
                             Else
-                                SqlQ = "SELECT Tk_No_FEA.Nome, Qual_ResulPto.ConcColi, Qual_ResulPto.ConcFosf, Qual_ResulPto.ConcDBO, Tk_No_FEA.Qual_ConcOD, Qual_ResulPto.ConcTDS, Qual_ResulPto.ConcAlgas, Qual_ResulPto.ConcNitro, Qual_ResulPto.ConcAmonia, Qual_ResulPto.ConcNitri, Qual_ResulPto.ConcNitra, Qual_ResulPto.ConcTemp FROM Tk_No_FEA INNER JOIN Qual_ResulPto ON Tk_No_FEA.NumPonto = Qual_ResulPto.NumPto ORDER BY Tk_No_FEA.Nome"
+                                SqlQ = "SELECT Tk_No_FEA.Nome, Qual_ResulPto.ConcColi, Qual_ResulPto.ConcFosf, Qual_ResulPto.ConcDBO, Qual_ResulPto.ConcOD, Qual_ResulPto.ConcTDS, Qual_ResulPto.ConcAlgas, Qual_ResulPto.ConcNitro, Qual_ResulPto.ConcAmonia, Qual_ResulPto.ConcNitri, Qual_ResulPto.ConcNitra, Qual_ResulPto.ConcTemp FROM Tk_No_FEA INNER JOIN Qual_ResulPto ON Tk_No_FEA.NumPonto = Qual_ResulPto.NumPto ORDER BY Tk_No_FEA.Nome"
                             End If
 
                             CommandQ.CommandText = SqlQ

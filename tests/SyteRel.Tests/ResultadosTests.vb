@@ -27,14 +27,15 @@ Public Class ResultadosTests
         Assert.Equal(New Double() {2, 1, 1, 1, 8, 5.5, 4, 1}, Resumo.Select(Function(V) Math.Round(V, 4)))
     End Sub
 
-    ' D4 returns half of what it takes to N2; with coliforms simulated on every link.
+    ' D4 returns half of what it takes to N2; with coliforms and DO simulated on every link.
     <Fact>
     Public Sub Resultados_MostraAlocacaoEQualidadeEFiltraAsDemandasComFalha()
         RedesDeTeste.Rede(WorkBco, 2)
-        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcColi = 1000, Qual_ConcTemp = 20",
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcColi = 1000, Qual_ConcTemp = 20, Qual_ConcOD = 8",
                              "UPDATE Tk_Link_FEA SET ComprCalc = 8.64, Qual_Base = 10, Qual_Veloc = 0.1, Qual_CoefColi = 1")
         Tk_G.Qual_CalcVeloc = False
         Tk_G.Qual_CalcColi = True
+        Tk_G.Qual_CalcOD = True
         F.botSimulaQual.Pushed = True
         Calcular()
         Dialogos(Sub(D)
@@ -57,7 +58,11 @@ Public Class ResultadosTests
         R.RBtnDemCom.PerformClick()
         Assert.True(Dem.Rows(0).Visible)
         Assert.False(Dem.Rows(1).Visible)
+        ' The junction N2 shows its DO result, the mix that leaves it.
+        Dim ODN2 As Object = R.FpSpreadResulPasQ.Sheets(0).Cells(0, 3).Value
         R.Close()
         Assert.InRange(R.FpSpreadResulDem.Right, 0, R.TabPage3.Width)
+        Assert.Equal(CDbl(BancoDeTeste.Valor(WorkBco, "SELECT ConcOD FROM Qual_ResulPto WHERE NumPto = 2")), CDbl(ODN2), 4)
+        Assert.True(CDbl(ODN2) > 0)
     End Sub
 End Class
