@@ -407,6 +407,13 @@ Public Class Aloca_MdRotinasEvol
     Private Sub bgWorkerFinalizou(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         ' After Parar, CalculaAloca has already closed Fr and given up the run.
         If Fr Is Nothing Then Exit Sub
+        ' An error on the worker leaves the best vector unfinished, so it is shown and nothing is read or saved.
+        If e.Error IsNot Nothing Then
+            MessageBox.Show("Erro na Rotina CalculaAloca." & Environment.NewLine & e.Error.Message, "Mensagem de Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Fr.Cursor = Cursors.Default
+            Fr.Close()
+            Exit Sub
+        End If
         Fr.LblCalc.Text = "Fim da otimização..."
         Fr.Refresh()
 
@@ -436,6 +443,8 @@ Public Class Aloca_MdRotinasEvol
     End Sub
 
     Private Sub bgWorkerProgresso(ByVal sender As Object, ByVal e As ProgressChangedEventArgs)
+        ' A report already on its way when Parar closed Fr is dropped.
+        If Fr Is Nothing Then Exit Sub
         Fr.lblProgresso.Text = "Geração n. " + e.UserState.ToString()
         Fr.LblCalc.Text = "Função Objetivo: " + de.FOMinGlobal.ToString("0.00")
         ' ConstMin above 0.01 is shown in red as a node-balance violation.
