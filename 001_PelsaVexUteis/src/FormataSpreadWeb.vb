@@ -203,8 +203,8 @@ Public Class FormataSpreadWeb
   End Sub
   ''' <summary>
   ''' Builds the cell type for tipo and binds column Coluna to field NomePropriedade, without
-  ''' writing any data. Coluna -1 appends a new column. The bounds apply only to Numero, and Itens
-  ''' only to ComboBox.
+  ''' writing any data. Coluna -1 appends a new column. The bounds and decimals apply only to Numero,
+  ''' and Itens and Valores only to ComboBox, whose cells keep the entry of Valores, not the text shown.
   ''' </summary>
   Public Shared Sub FormataColuna(ByVal tipo As SpreadTipoColuna, _
                                   ByRef Sheet As FarPoint.Web.Spread.SheetView, _
@@ -233,6 +233,8 @@ Public Class FormataSpreadWeb
         Dim TipoColuna As New FarPoint.Web.Spread.ComboBoxCellType
         ' The combo offers exactly the strings in Itens, in array order.
         TipoColuna.Items = Itens
+        TipoColuna.Values = Valores
+        TipoColuna.UseValue = True
         Sheet.Columns(Coluna).CellType = TipoColuna
       Case SpreadTipoColuna.TextBox
         Dim TipoColuna As New FarPoint.Web.Spread.TextCellType
@@ -242,7 +244,7 @@ Public Class FormataSpreadWeb
         ' A new NumberFormatInfo is culture-independent, so the column uses "." as its decimal
         ' separator whatever the server culture is.
         Dim NumFormat As New System.Globalization.NumberFormatInfo()
-        NumFormat.NumberDecimalDigits = 3
+        NumFormat.NumberDecimalDigits = CasasDecimais
         TipoColuna.NumberFormat = NumFormat
         ' Zero stands for no bound given and selects the default 99999999. The minimum follows the
         ' same rule, with -999999999 as its default.
@@ -275,6 +277,7 @@ Public Class FormataSpreadWeb
     Sheet.Columns(Coluna).DataField = NomePropriedade
     Sheet.Columns(Coluna).Label = HeaderTxt
     Sheet.Columns(Coluna).Width = Largura
+    Sheet.Columns(Coluna).Locked = SomenteLeitura
 
     ' Difere atribuição - Para não ferir o código
     ' acima onde já atribui Largura.

@@ -77,6 +77,7 @@ Namespace FarPoint.Web.Spread
         Public Property Label As String
         Public Property Width As Integer
         Public Property HorizontalAlign As HorizontalAlign
+        Public Property Locked As Boolean
     End Class
 
     Public Class StyleInfo
@@ -108,6 +109,8 @@ Namespace FarPoint.Web.Spread
     Public Class ComboBoxCellType
         Inherits BaseCellType
         Public Property Items As String()
+        Public Property Values As String()
+        Public Property UseValue As Boolean
     End Class
 
     Public Class DoubleCellType

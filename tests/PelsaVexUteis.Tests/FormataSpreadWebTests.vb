@@ -33,8 +33,8 @@ Public Class FormataSpreadWebTests
     Public Sub FormataColunas_DefinemTipoLimitesEVinculo()
         Dim Sheet As New SheetView With {.ColumnCount = 2}
         FormataSpreadWeb.FormataColunaNumero(Sheet, 0, 80, "Vazão", "Vazao", 3, HorizontalAlign.Right, False)
-        FormataSpreadWeb.FormataColunaNumero(Sheet, 1, 80, "Nível", "Nivel", 3, HorizontalAlign.Right, 10, -5, False)
-        FormataSpreadWeb.FormataColunaCombo(Sheet, -1, 90, "Tipo", "Tipo", {"A", "B"}, Nothing, HorizontalAlign.Left, False)
+        FormataSpreadWeb.FormataColunaNumero(Sheet, 1, 80, "Nível", "Nivel", 2, HorizontalAlign.Right, 10, -5, False)
+        FormataSpreadWeb.FormataColunaCombo(Sheet, -1, 90, "Tipo", "Tipo", {"A", "B"}, {"1", "2"}, HorizontalAlign.Left, False)
         FormataSpreadWeb.FormataColunaData(Sheet, -1, 70, "Data", "Data", HorizontalAlign.Center, False)
         FormataSpreadWeb.FormataColunaTexto(Sheet, -1, 120, "Nome", "Nome", HorizontalAlign.Left, True)
 
@@ -43,10 +43,17 @@ Public Class FormataSpreadWebTests
         Assert.Equal(99999999, Padrao.MaximumValue)
         Assert.Equal(-999999999, Padrao.MinimumValue)
         Assert.Equal(".", Padrao.NumberFormat.NumberDecimalSeparator)
+        Assert.Equal(3, Padrao.NumberFormat.NumberDecimalDigits)
+        Assert.False(Sheet.Columns(0).Locked)
         Dim Limitado = DirectCast(Sheet.Columns(1).CellType, DoubleCellType)
         Assert.Equal(10, Limitado.MaximumValue)
         Assert.Equal(-5, Limitado.MinimumValue)
-        Assert.Equal({"A", "B"}, DirectCast(Sheet.Columns(2).CellType, ComboBoxCellType).Items)
+        Assert.Equal(2, Limitado.NumberFormat.NumberDecimalDigits)
+        With DirectCast(Sheet.Columns(2).CellType, ComboBoxCellType)
+            Assert.Equal({"A", "B"}, .Items)
+            Assert.Equal({"1", "2"}, .Values)
+            Assert.True(.UseValue)
+        End With
         Assert.Equal("dd/MM/yyyy", DirectCast(Sheet.Columns(3).CellType, DateTimeCellType).DateTimeFormat.ShortDatePattern)
         With Sheet.Columns(4)
             Assert.IsType(Of TextCellType)(.CellType)
@@ -54,6 +61,7 @@ Public Class FormataSpreadWebTests
             Assert.Equal("Nome", .Label)
             Assert.Equal(120, .Width)
             Assert.Equal(HorizontalAlign.Left, .HorizontalAlign)
+            Assert.True(.Locked)
         End With
     End Sub
 End Class
