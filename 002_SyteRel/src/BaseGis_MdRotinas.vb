@@ -534,7 +534,7 @@ Public Module BaseGis_MdRotinas
     ''' </summary>
     Public Sub AtualizaListaLayers_List(ByRef Lst As ListBox, ByVal LedoBanco As Boolean, ByVal QuemChama As Integer, ByVal VaiTirardoBco As Boolean, ByVal TipodeSelecao As Integer)
         'QuemChama 0=> Qualquer um; 1 => Areas de Limite; 2 => Grupos de Outorga; 3=> Grupos de Usuários
-        'TipodeSelecao 0 => SingleSelection; 1 => Multi-SimpleSelection; 2=> Multi-ExtendedSelection
+        'TipodeSelecao is the SelectionMode value: 1 => One; 2 => MultiSimple; 3 => MultiExtended
         Dim RSet As OleDb.OleDbDataReader
         Dim Comando As OleDb.OleDbCommand
         Dim Conexao As OleDb.OleDbConnection
