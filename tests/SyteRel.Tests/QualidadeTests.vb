@@ -148,6 +148,23 @@ Public Class QualidadeTests
         Assert.Equal(10 * Math.Exp(-0.99), Lnk("ConcDBOFim", 1), 3)
     End Sub
 
+    ' L1 (BOD 40 from R1, Kd 1, Ks 0, K2 2) runs out of oxygen and gets some back before its end. L2,
+    ' with a sediment demand of 40, ends with none, though its BOD alone would not use it up: its BOD
+    ' then decays over its day at 0.99 (Kd 0.49, as in the test above), whatever L1's anoxic stretch was.
+    <Fact>
+    Public Sub Calcular_LinkSemODNaoHerdaOTrechoAnoxicoDeOutro()
+        Tk_G.Qual_CalcDBO = True
+        Tk_G.Qual_CalcOD = True
+        BancoDeTeste.Executa(WorkBco, "UPDATE Tk_Res_FEA SET Qual_ConcOD = 8, Qual_ConcDBO = 40",
+            "UPDATE Tk_No_FEA SET Qual_ConcOD = 9 WHERE UID = 1",
+            "UPDATE Tk_Link_FEA SET Qual_CoefKd = 1, Qual_CoefKs = 0, Qual_CoefK2 = 2 WHERE UID = 1",
+            "UPDATE Tk_Link_FEA SET Qual_CoefSOD = 40 WHERE UID = 2")
+        Calcular()
+
+        Assert.Equal(0, Lnk("ConcODFim", 2))
+        Assert.Equal(Lnk("ConcDBOIni", 2) * Math.Exp(-0.99), Lnk("ConcDBOFim", 2), 3)
+    End Sub
+
     ' DO alone, without BOD: L1 only takes up oxygen from the air over its day (K2 0.5).
     <Fact>
     Public Sub Calcular_ODSemDBOSoReaera()
