@@ -663,12 +663,15 @@ Module Qual_modRotinas
                     End If
 
                     'DBO:
+                    ' K1 is decomposition (theta 1.047) and Kb is settling (theta 1.024).
+                    ' Their sum KrDBO removes BOD along the link. K1 alone drives the oxygen
+                    ' demand in the DO block, which divides by these rates even with BOD off.
+                    K1(UIDLink) = CoefKd * 1.047 ^ (LnkTemp(UIDLink, 1) - 20)
+                    Kb = CoefKs * 1.024 ^ (LnkTemp(UIDLink, 1) - 20)
+                    KrDBO(UIDLink) = K1(UIDLink) + Kb
                     If Not Tk_G.Qual_CalcDBO Then
                         LnkDBO(UIDLink, 1) = 0
                         LnkDBO(UIDLink, 2) = 0
-                        ' The DO block divides by these rates; with no BOD the terms they weigh are 0.
-                        K1(UIDLink) = CoefKd * 1.047 ^ (LnkTemp(UIDLink, 1) - 20)
-                        KrDBO(UIDLink) = K1(UIDLink) + CoefKs * 1.024 ^ (LnkTemp(UIDLink, 1) - 20)
                     Else
                         If EhRes(NoIni) Then
                             LnkDBO(UIDLink, 1) = PtoDBO(NoIni)
@@ -683,12 +686,6 @@ Module Qual_modRotinas
                             Next
                             LnkDBO(UIDLink, 1) = (Soma2 * Soma1 + PtoLanc(NoIni) * PtoDBO(NoIni)) / (Soma2 + PtoLanc(NoIni))
                         End If
-                        ' K1 is decomposition (theta 1.047) and Kb is settling (theta 1.024).
-                        ' Their sum KrDBO removes BOD along the link. K1 alone drives the oxygen
-                        ' demand in the DO block.
-                        K1(UIDLink) = CoefKd * 1.047 ^ (LnkTemp(UIDLink, 1) - 20)
-                        Kb = CoefKs * 1.024 ^ (LnkTemp(UIDLink, 1) - 20)
-                        KrDBO(UIDLink) = K1(UIDLink) + Kb
                         LnkDBO(UIDLink, 2) = LnkDBO(UIDLink, 1) * Exp(-KrDBO(UIDLink) * (ComprCalcKm * 1000) / (Veloc(UIDLink) * 86400))
                     End If
 
